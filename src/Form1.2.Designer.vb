@@ -1,0 +1,53 @@
+Partial Class Form1
+    Inherits BaseForm
+
+    Friend WithEvents cmsCopyValue As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsCopyLine As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem6 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuOpen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuOpenReadOnly As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEdits As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCopy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuAllSelect As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCopyLine As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCopyFull As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCopyValue As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsDel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents cmsAllSelect As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuExport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuLoadTemplate As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents chkRegEx As System.Windows.Forms.CheckBox
+    Friend WithEvents btnRegSample As System.Windows.Forms.Button
+    Friend WithEvents cmsRegSample As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents cmsRegSample_Start As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsRegSample_End As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsRegSample_List As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsRegSample_NotList As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsRegSample_Group As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsRegSample_One As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsRegSample_ZeroUp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsRegSample_OneUp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsRegSample_ZeroOne As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsRegSample_Or As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsRegSample_n As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsRegSample_nUp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents cmsRegSample_n_m As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents grpSerchOption As System.Windows.Forms.GroupBox
+    Friend WithEvents btnSearchOption As System.Windows.Forms.Button
+    Friend WithEvents pnlSearch As System.Windows.Forms.Panel
+    Friend WithEvents chkSearchShape As System.Windows.Forms.CheckBox
+    Friend WithEvents chkSearchWord As System.Windows.Forms.CheckBox
+    Friend WithEvents grpTarget As System.Windows.Forms.GroupBox
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents ToolStripMenuItem8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents cmsRegSample_ZeroUpShort As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsRegSample_OneUpShort As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents chkSearchTable As System.Windows.Forms.CheckBox
+End Class

@@ -1,0 +1,673 @@
+Partial Public Class Form1
+
+    Inherits Syreza.BaseForm
+
+    '------------------------------------------------------------
+	' 変数定義
+
+	'----------------------------------------------------------------------
+	'// 読み込みクリック
+	Private Sub Get_LoadTemplate(ByVal sPath As String)
+
+		Dim iCol As Integer
+		Dim iRow As Integer
+		Dim xlRngVal As Object = Nothing
+		Dim xlCell1 As Object = Nothing
+		Dim xlCell2 As Object = Nothing
+		Dim bState As Boolean = True
+		Dim vValues As Array = Nothing
+
+		Try
+			'// 開く
+			OfficeUtil.XLS_Open_File(sPath, 0, True, False, False, "")
+
+			If OfficeUtil.xlBook Is Nothing Then
+				MessageBox.Show("ファイルが読み込めませんでした。" & vbCrLf & sPath, AppUtil.Title, MessageBoxButtons.OK, MessageBoxIcon.Error)
+				Exit Try
+			End If
+
+			xlRngVal = OfficeUtil.xlBook.Worksheets
+			xlCell1 = xlRngVal.Item(1)
+			OfficeUtil.XLS_Last_Cell(xlCell1, iCol, iRow)
+
+			' A template must have exactly two columns: search words in column 1 and replacements
+			' in column 2.
+			If iCol <> 2 Then
+				bState = False
+			End If
+
+			With xlCell1
+				xlCell2 = .Range(.Cells(1, 1), .Cells(iRow, iCol))
+
+				vValues = xlCell2.Value
+
+				' A range of a single cell returns a scalar rather than an array, so that case is
+				' rejected.
+				If IsArray(xlCell2.Value) Then
+					vValues = xlCell2.Value
+				Else
+					bState = False
+				End If
+			End With
+
+			If bState = False Then
+				MessageBox.Show("ファイルが読み込めませんでした。" & vbCrLf & sPath, AppUtil.Title, MessageBoxButtons.OK, MessageBoxIcon.Error)
+				Exit Try
+			End If
+
+			Dim iCnt As Integer = 1
+
+			Dim S1 As New System.Text.StringBuilder()
+
+			' The Excel value array is 1-based. Rows are joined with "|", and empty cells become
+			' "". Example: rows (a,x) and (b,y) give "a|b" and "x|y".
+			For iY As Integer = 1 To iRow
+				S1.Append(CheckUtil.IsNothingEx(vValues.GetValue(iY, iCnt), "") & "|")
+			Next
+			' This drops the trailing separator.
+			S1.Remove(S1.Length - 1, 1)
+
+			iCnt = 2
+
+			Dim S2 As New System.Text.StringBuilder()
+
+			For iY As Integer = 1 To iRow
+				S2.Append(CheckUtil.IsNothingEx(vValues.GetValue(iY, iCnt), "") & "|")
+			Next
+			S2.Remove(S2.Length - 1, 1)
+
+			cboSearch.Text = S1.ToString
+			cboReplace.Text = S2.ToString
+
+			S1 = Nothing
+			S2 = Nothing
+
+		Finally
+
+			' COM objects are released in reverse order of acquisition, whether the load failed or
+			' succeeded.
+			OfficeUtil.MRComObject(xlCell2)
+			OfficeUtil.MRComObject(xlCell1)
+			OfficeUtil.MRComObject(xlRngVal)
+
+		End Try
+
+		' This runs after every path, including the early Exit Try, so Excel is always closed.
+		OfficeUtil.XLS_Close_App()
+
+	End Sub
+
+	Private Sub Context_Copy()
+		Dim Buf As System.Text.StringBuilder = New System.Text.StringBuilder
+		Dim lv1 As ListViewItem
+		' File paths are copied only from the file list tab.
+		If Me.tabSyori.SelectedIndex = 0 Then
+			For Each lv1 In Me.lvwSearch.SelectedItems
+				'//--------------------------------------------------------------
+				'// ディレクトリ＋ファイル名
+				Buf.AppendLine(FileUtil.CombinePath(lv1.Text, lv1.SubItems(1).Text))
+			Next
+			' Clipboard.SetText throws on an empty string, so nothing is copied when no row is
+			' selected.
+			If Buf.Length <> 0 Then
+				Clipboard.SetText(Buf.ToString)
+			End If
+		End If
+	End Sub
+
+	Private Sub Context_CopyLine()
+		Dim Buf As System.Text.StringBuilder = New System.Text.StringBuilder
+		Dim lv1 As ListViewItem
+		For Each lv1 In Me.lvwReplace.SelectedItems
+			'//--------------------------------------------------------------
+			'// 行
+			Buf.Append(lv1.SubItems(0).Text & vbTab)
+			'//--------------------------------------------------------------
+			'// ディレクトリ
+			Buf.Append(lv1.SubItems(1).Text & vbTab)
+			'//--------------------------------------------------------------
+			'// ファイル名
+			Buf.Append(lv1.SubItems(2).Text & vbTab)
+			'//--------------------------------------------------------------
+			'// 対象
+			Buf.Append(lv1.SubItems(3).Text & vbTab)
+			'//--------------------------------------------------------------
+			'// 値
+			Buf.Append(lv1.SubItems(4).Text & vbTab)
+			Buf.AppendLine()
+		Next
+		Clipboard.SetText(Buf.ToString)
+	End Sub
+
+	Private Sub Context_CopyFull()
+		Dim Buf As System.Text.StringBuilder = New System.Text.StringBuilder
+		Dim lv1 As ListViewItem
+		For Each lv1 In Me.lvwReplace.SelectedItems
+			'//--------------------------------------------------------------
+			'// ディレクトリ＋ファイル名
+			Buf.AppendLine(FileUtil.CombinePath(lv1.SubItems(1).Text, lv1.SubItems(2).Text))
+		Next
+		Clipboard.SetText(Buf.ToString)
+	End Sub
+
+	Private Sub Context_CopyValue()
+		Dim Buf As System.Text.StringBuilder = New System.Text.StringBuilder
+		Dim lv1 As ListViewItem
+		For Each lv1 In Me.lvwReplace.SelectedItems
+			Buf.AppendLine(lv1.SubItems(4).Text)
+		Next
+		Clipboard.SetText(Buf.ToString)
+	End Sub
+
+	Private Sub Context_Del()
+		Dim ObjList As ListViewFile = Nothing
+		If Me.tabSyori.SelectedIndex() = 0 Then
+			ObjList = Me.lvwSearch
+		Else
+			ObjList = Me.lvwReplace
+		End If
+		ObjList.SelectedItemRemove()
+		ObjList = Nothing
+	End Sub
+
+	Private Sub Context_AllSelect()
+		Dim ObjList As ListViewFile = Nothing
+		If Me.tabSyori.SelectedIndex() = 0 Then
+			ObjList = Me.lvwSearch
+		Else
+			ObjList = Me.lvwReplace
+		End If
+		ObjList.SelectAllItem()
+		ObjList = Nothing
+	End Sub
+
+
+	'----------------------------------------------------------------------
+	'// 検索開始処理
+	Private Function Search_Word() As Boolean
+
+		Dim sRet As Boolean = False
+
+		If Me.lvwSearch.Items.Count <= 0 Then
+			MsgBox("Wordファイルが指定されていません。" & vbCrLf & _
+			 "Wordファイル もしくは フォルダ をリストにドラッグ＆ドロップして追加してください。", _
+			  MsgBoxStyle.Exclamation, AppUtil.Title)
+			Exit Function
+		End If
+
+		If Me.cboSearch.Text = "" Then
+			MsgBox("検索条件が入力されていません。", MsgBoxStyle.Exclamation, AppUtil.Title)
+			Exit Function
+		End If
+
+		Me.Cursor = Cursors.AppStarting
+
+		'//結果をクリア
+		Me.lvwReplace.Items.Clear()
+
+		'//列ソート
+		Me.listViewItemSorter.Column = 0
+		Me.listViewItemSorter.Order = SortOrder.Ascending
+		' The results are sorted by column 0 before the search fills them. Replace_Word sorts on
+		' the same key.
+		Me.lvwReplace.Sort()
+
+		'//オプションを設定する
+		Setting.chkSearchWord = Me.chkSearchWord.Checked
+		Setting.chkSearchShape = Me.chkSearchShape.Checked
+		Setting.chkSearchTable = Me.chkSearchTable.Checked
+		Me.tssLabel.Text = "検索を開始します。"
+		Refresh()
+
+		'//処理対象数分ダイアログを表示する
+		Dim objDialog As New frmDialog
+		objDialog.Text = "検索中"
+
+		ControlUtil.FrmParentCenter(Me, objDialog)
+
+		'// ダイアログを表示する
+		objDialog.Owner = Me
+		objDialog.Show()
+		objDialog.Refresh()
+
+		'//メニュータブは使用不可
+		Me.tabSyori.Enabled = False
+		Me.MenuStrip1.Enabled = False
+
+		'//置換転記
+		Me.txtSearch.Text = Me.cboSearch.Text
+
+		'//置換タブに移動する
+		Me.tabSyori.SelectedIndex = 1
+		Me.cboReplace.Focus()
+		Refresh()
+
+		'//バックグラウンド処理へデータ受け渡し
+		tBgw.cmbSearch = Me.cboSearch.Text
+		tBgw.chkUpLow = Me.chkUpLow.Checked
+		tBgw.chkWide = Me.chkWide.Checked
+		tBgw.chkRegEx = Me.chkRegEx.Checked
+		tBgw.cboUpDown = Me.cboUpDown.SelectedIndex
+		tBgw.aFile = New Collections.ArrayList
+
+		'//中断フラグ
+		tBgw.bCancel = False
+
+		Dim lv As ListViewItem
+
+		'//リストからファイルを追加
+		For Each lv In Me.lvwSearch.Items
+			tBgw.aFile.Add(FileUtil.CombinePath(lv.Text, lv.SubItems(1).Text))
+		Next
+
+		lv = Nothing
+
+		clsSearch.StatusLabel = Me.tssLabel
+		clsSearch.ListViewRep = Me.lvwReplace
+		clsSearch.WindowState = Me.WindowState
+
+		'//ワード検索開始
+		sRet = clsSearch.Search_Word_Files(objDialog)
+
+		Me.Cursor = Cursors.Default
+
+		objDialog.Dispose()
+
+		Me.tabSyori.Enabled = True
+		Me.MenuStrip1.Enabled = True
+
+		If tBgw.bCancel Then
+			Me.tssLabel.Text = "検索を中断しました。"
+		Else
+			Me.tssLabel.Text = "検索を終了しました。[件数：" & Me.lvwReplace.Items.Count & "]"
+		End If
+		' On failure the file tab and search box get focus again, so the input can be corrected.
+		If sRet Then
+			Me.cboReplace.Focus()
+		Else
+			Me.tabSyori.SelectedIndex = 0
+			Me.cboSearch.Focus()
+		End If
+
+		'//リストの位置を初期化する
+		With Me.lvwReplace
+			If .Items.Count > 0 Then
+				If .CanFocus = True Then
+					.TopItem = .Items(0)
+				End If
+			End If
+		End With
+
+		'//検索文字を検索履歴に追加する
+		With Me.cboSearch
+			' Text is added to the history only if it is not already there, and the newest entry
+			' goes to the top.
+			If .FindStringExact(.Text) < 0 Then
+				.Items.Insert(0, .Text)
+			End If
+		End With
+
+	End Function
+
+	'----------------------------------------------------------------------
+	'// 置換開始処理
+	Private Function Replace_Word() As Boolean
+
+		Dim sRet As Boolean
+		Dim i As Integer
+		Dim cnt As Integer = 0
+		Dim lv As ListViewItem
+
+		sRet = True
+
+		'//同じでないとエラー
+		If tBgw.cmbSearch <> Me.cboSearch.Text Then
+			sRet = False
+		ElseIf tBgw.cboUpDown <> Me.cboUpDown.SelectedIndex Then
+			sRet = False
+		ElseIf tBgw.chkUpLow <> Me.chkUpLow.Checked Then
+			sRet = False
+		ElseIf tBgw.chkWide <> Me.chkWide.Checked Then
+			sRet = False
+		ElseIf tBgw.chkRegEx <> Me.chkRegEx.Checked Then
+			sRet = False
+		End If
+
+		If sRet = False Then
+			MsgBox("検索条件と検索結果が一致しません。再度検索してください。", _
+			  MsgBoxStyle.Exclamation, AppUtil.Title)
+			Exit Function
+		End If
+
+		If tBgw.chkRegEx = False Then
+			' Pairs are matched by position after splitting on "|". Replace_Target indexes
+			' aReplace by the search index, so the counts must be equal.
+			If Split(Me.cboSearch.Text, "|").Length <> Split(Me.cboReplace.Text, "|").Length Then
+				MsgBox("検索と置換のキーワードの数が一致しません。", _
+				  MsgBoxStyle.Exclamation, AppUtil.Title)
+				Exit Function
+			End If
+		End If
+
+		tBgw.cmbReplace = Me.cboReplace.Text
+
+		'// 検査する
+		If Check_Replace() = False Then
+
+		End If
+
+		cnt = 0
+		For Each lv In Me.lvwReplace.SelectedItems
+			' Rows coloured C_ROW_REPLACE count as already replaced and are left out of both the
+			' count and tReplace.
+			If lv.BackColor.ToArgb <> C_ROW_REPLACE.ToArgb Then
+				cnt += 1
+			End If
+		Next
+		lv = Nothing
+
+		If cnt = 0 Then
+			MsgBox("置換対象がありません。", _
+			  MsgBoxStyle.Exclamation, AppUtil.Title)
+			Exit Function
+		End If
+
+		Dim str1 As String = cnt & " 件置換しますがよろしいですか？"
+		Dim oMsg As MsgBoxResult = MsgBox(str1, MsgBoxStyle.Question Or MsgBoxStyle.YesNo, AppUtil.Title)
+
+		If oMsg <> MsgBoxResult.Yes Then Exit Function '//キャンセル
+
+		Me.Cursor = Cursors.WaitCursor
+
+		Me.tssLabel.Text = "置換を開始します。"
+		Refresh()
+
+		'//ダイアログを開く
+		Dim objDialog As New frmDialog()
+		objDialog.Text = "置換中"
+
+		ControlUtil.FrmParentCenter(Me, objDialog)
+
+		'// ダイアログを表示する
+		objDialog.Owner = Me
+		objDialog.Show()
+		objDialog.Refresh()
+
+		'//メニュータブは使用不可
+		Me.tabSyori.Enabled = False
+		Me.MenuStrip1.Enabled = False
+		Refresh()
+
+		'//初期化
+		tBgw.sResultMsg = ""
+
+		'//バックアップする
+		tBgw.chkBackup = Setting.chkBackup
+		tBgw.chkReplaceBC = Setting.chkReplaceBC
+		tBgw.cReplaceBC = Setting.cReplaceBC
+		tBgw.chkListDelete = Setting.chkListDelete
+		tBgw.chkReadOnlyRep = Setting.chkReadOnlyRep
+
+		'//中断フラグ
+		tBgw.bCancel = False
+
+		'//対象をカウントする
+		ReDim tBgw.tReplace(Me.lvwReplace.SelectedItems.Count() - 1)
+
+		'//置換対象
+		Me.lvwReplace.BeginUpdate()
+
+		Me.lvwReplace.Refresh()
+
+		' The current sort is saved, then forced to column 0 ascending, so lv.Index stored as Row
+		' matches this fixed order. The Finally block restores the saved sort even if replacing
+		' throws.
+		Dim col As Integer = Me.listViewItemSorter.Column
+		Dim ord As SortOrder = Me.listViewItemSorter.Order
+
+		Me.listViewItemSorter.Column = 0
+		Me.listViewItemSorter.Order = SortOrder.Ascending
+		Me.lvwReplace.Sort()
+
+		cnt = 0
+
+		'// AllData
+		For Each lv In Me.lvwReplace.SelectedItems
+
+			If lv.BackColor.ToArgb() <> C_ROW_REPLACE.ToArgb() Then
+
+				With tBgw
+
+					i = cnt
+
+					.tReplace(i).Path = lv.SubItems(1).Text
+					.tReplace(i).Name = lv.SubItems(2).Text
+					.tReplace(i).Target = lv.SubItems(3).Text
+					.tReplace(i).Value = lv.SubItems(4).Text
+					.tReplace(i).RepValue = lv.SubItems(5).Text
+					.tReplace(i).Row = lv.Index
+					.tReplace(i).Position = lv.SubItems(6).Text
+
+					cnt += 1
+
+				End With
+
+			End If
+
+		Next
+
+		lv = Nothing
+
+		clsReplace.StatusLabel = Me.tssLabel
+		clsReplace.ListViewRep = Me.lvwReplace
+
+		Try
+			'//置換開始
+			clsReplace.Replace_Word_File(objDialog)
+
+		Finally
+
+			Me.Cursor = Cursors.Default
+
+			objDialog.Dispose()
+
+			Me.tabSyori.Enabled = True
+			Me.MenuStrip1.Enabled = True
+
+			With Me.listViewItemSorter
+				.Column = col
+				.Order = ord
+			End With
+
+			Me.lvwReplace.Sort()
+
+			Me.lvwReplace.EndUpdate()
+			Me.lvwReplace.Focus()
+		End Try
+
+		If tBgw.sResultMsg <> "" Then
+			tBgw.sResultMsg = "いくつかの置換に失敗しました。以下の理由が考えられます。" & vbCrLf & vbCrLf & tBgw.sResultMsg
+			MsgBox(tBgw.sResultMsg, MsgBoxStyle.Exclamation, AppUtil.Title)
+		Else
+			If Setting.chkFinishMsg = True Then
+				MsgBox("置換が完了しました。", MsgBoxStyle.Information, AppUtil.Title)
+			End If
+		End If
+
+		Me.tssLabel.Text = "置換を終了しました。"
+
+		'//検索文字を検索履歴に追加する
+		With Me.cboReplace
+			' Same history rule as the search box: no duplicates, and the newest entry goes first.
+			If .FindStringExact(.Text) < 0 Then
+				.Items.Insert(0, .Text)
+			End If
+		End With
+
+	End Function
+
+
+	Private Sub Show_FormOption(Optional ByRef clsSetting As Object = Nothing)
+
+		Dim objDialog As New frmOption
+
+		With objDialog
+			.Setting = clsSetting
+			.Text = "環境設定"
+			.ShowDialog()
+			' Settings are saved and the tray icon mode applied only when the dialog reports
+			' changed values.
+			If .UpdateValues = True Then
+				IniUtil.Set_OptionSetting(clsSetting, AppUtil.Path.Ini)
+
+				If CType(clsSetting, clsSetting).chkTaskIcon = True Then
+					Me.NotifyIcon = TaskIconType.Minimized
+				Else
+					Me.NotifyIcon = TaskIconType.None
+				End If
+
+			End If
+			.Dispose()
+		End With
+
+	End Sub
+
+
+	Private Sub Add_cboSearch_Text(ByVal String1 As String)
+		Me.cboSearch.Text = Me.cboSearch.Text & String1
+		Me.cboSearch.Focus()
+
+		' The caret is moved to the end so that further appended text follows the existing text.
+		Me.cboSearch.SelectionStart = Me.cboSearch.Text.Length
+		Me.cboSearch.SelectionLength = 0
+
+	End Sub
+
+	Private Sub SetSearchOptionDisp(bVisible As Boolean)
+		With Me.grpSerchOption
+			If bVisible = True Then
+				.Height = C_SRARCH_MAX
+				.Enabled = True
+
+				Me.btnSearchOption.Text = "-"
+			Else
+				.Height = C_SRARCH_MIN
+				.Enabled = False
+				Me.btnSearchOption.Text = "+"
+			End If
+		End With
+	End Sub
+
+	Private Function Check_Replace() As Boolean
+
+		Dim Cnt As Integer = 0
+
+		Dim lv1 As ListViewItem
+
+		'// AllData
+		For Each lv1 In Me.lvwReplace.Items
+
+			If lv1.BackColor.ToArgb() <> C_ROW_REPLACE.ToArgb() Then
+
+				' Column 5 gets a preview of each not-yet-replaced row. It is later passed on as
+				' RepValue.
+				lv1.SubItems(5).Text = Replace_Target(lv1.SubItems(4).Text)
+
+			End If
+
+		Next
+		lv1 = Nothing
+
+	End Function
+
+	'----------------------------------------------------------------------
+	'// ターゲットの行を置換する
+	Private Function Replace_Target(ByVal sTarget As String) As String
+
+		Dim cnt As Integer
+		Dim i As Integer
+		Dim sChar As String
+		Dim sNext As String
+		Dim Mtc As System.Text.RegularExpressions.Match
+		Dim sTarget1 As String = sTarget
+		Dim aSearch() As String
+		Dim aReplace() As String
+		Dim S1 As System.Text.StringBuilder
+
+		If tBgw.chkRegEx = True Then
+
+			Try
+				Make_Regex(tBgw.cmbSearch, tBgw.chkWide, tBgw.chkUpLow, False, tBgw.chkRegEx)
+			Catch ex As Exception
+				MessageBox.Show(ex.Message, "正規表現エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+				Replace_Target = sTarget
+				Exit Function
+			End Try
+
+			' In regex mode the whole search text is one pattern, so "|" means alternation there.
+			' The whole replace text is applied to every match in one call.
+			sTarget1 = oRegExp.Replace(sTarget1, tBgw.cmbReplace)
+
+		Else
+
+			aSearch = Split(tBgw.cmbSearch, "|")
+			aReplace = Split(tBgw.cmbReplace, "|")
+
+			' Each replacement character is followed by a tab marker, so later search pairs cannot
+			' match text that an earlier pair produced. Example: search "a|b", replace "b|c" turns
+			' "ab" into "b\tb", then "b\tc\t", and finally "bc" rather than "cc".
+			For cnt = 0 To UBound(aSearch)
+				S1 = New System.Text.StringBuilder
+
+				For Each sChar In aReplace(cnt).ToCharArray
+					S1.Append(sChar & vbTab)
+				Next
+				aReplace(cnt) = S1.ToString
+				Try
+					Make_Regex(aSearch(cnt), tBgw.chkWide, tBgw.chkUpLow, False, tBgw.chkRegEx)
+				Catch ex As Exception
+					MessageBox.Show(ex.Message, "正規表現エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+					Replace_Target = sTarget
+					Exit Function
+				End Try
+				i = 0
+
+				Do
+					Mtc = oRegExp.Match(sTarget1, i)
+
+					If Mtc.Success = False Then
+						Exit Do
+					End If
+
+					sNext = ""
+					If sTarget1.Length > Mtc.Index + Mtc.Length Then
+						sNext = sTarget1.Substring(Mtc.Index + Mtc.Length, 1)
+					End If
+
+					' A match followed by a tab is text inserted by an earlier pair, so it is left
+					' as is.
+					If sNext <> vbTab Then
+						' The count of 1 and the start at Mtc.Index mean only this match is
+						' replaced; the rest of the string is scanned again in the next pass.
+						sTarget1 = oRegExp.Replace(sTarget1, aReplace(cnt), 1, Mtc.Index)
+					End If
+
+					' The next scan starts after the inserted replacement, so the replacement's
+					' own characters are not matched again.
+					i = Mtc.Index + aReplace(cnt).Length
+
+				Loop
+
+			Next
+
+			' This removes the tab markers once all pairs are done; the result is the plain
+			' replaced text.
+			sTarget1 = Replace(sTarget1, vbTab, "")
+
+		End If
+
+		Replace_Target = sTarget1
+
+	End Function
+
+End Class
