@@ -710,6 +710,47 @@ Public Class CheckUtil
         ' pattern found anywhere in String1 returns True, and an empty String2 matches every
         ' string.
         Try
+            Dim sExp As String = Make_Pattern(String2, bWide)
+            Dim bResult As Boolean = False
+
+            Dim swRegex As System.Text.RegularExpressions.Regex = Nothing
+            If bUpLow = False Then
+                '文字の大小を区別しない
+                swRegex = _
+                    New System.Text.RegularExpressions.Regex( _
+                        sExp, _
+                        System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            Else
+                '文字の大小を区別する
+                swRegex = _
+                    New System.Text.RegularExpressions.Regex( _
+                        sExp)
+            End If
+
+            Dim swMatch As System.Text.RegularExpressions.Match = swRegex.Match(String1)
+            bResult = swMatch.Success
+            swRegex = Nothing
+            swMatch = Nothing
+
+            Return bResult
+
+        Catch ex As Exception
+            Throw
+        Finally
+
+        End Try
+    End Function
+
+    '''--------------------------------------------------------------------------------------------------------------------------------
+    ''' <summary>
+    ''' IsMach_Regex の検索文字列を正規表現パターンにする
+    ''' </summary>
+    ''' <param name="String2">文字列(正規表現)</param>
+    ''' <param name="bWide">True=特殊記号をエスケープする、False=1文字ずつ全角・半角どちらにも一致させる</param>
+    ''' <returns>正規表現パターン</returns>
+    '''--------------------------------------------------------------------------------------------------------------------------------
+    Public Shared Function Make_Pattern(ByVal String2 As String, ByVal bWide As Boolean) As String
+        Try
             Dim sExp As String = String2
 
             'チェック
@@ -733,7 +774,6 @@ Public Class CheckUtil
 
             '正規表現生成
 
-            Dim bResult As Boolean = False
             ' "^", "$" and "|" stay unescaped and keep their regex meaning. For example,
             ' "*.xls|*.csv" becomes "\*\.xls|\*\.csv" and matches either literal text.
             If bWide Then
@@ -799,31 +839,10 @@ Public Class CheckUtil
                 sExp = oBuild.ToString
             End If
 
-            Dim swRegex As System.Text.RegularExpressions.Regex = Nothing
-            If bUpLow = False Then
-                '文字の大小を区別しない
-                swRegex = _
-                    New System.Text.RegularExpressions.Regex( _
-                        sExp, _
-                        System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-            Else
-                '文字の大小を区別する
-                swRegex = _
-                    New System.Text.RegularExpressions.Regex( _
-                        sExp)
-            End If
-
-            Dim swMatch As System.Text.RegularExpressions.Match = swRegex.Match(String1)
-            bResult = swMatch.Success
-            swRegex = Nothing
-            swMatch = Nothing
-
-            Return bResult
+            Return sExp
 
         Catch ex As Exception
             Throw
-        Finally
-
         End Try
     End Function
 

@@ -15,7 +15,7 @@ Public Class IniUtil
             ByVal lpFileName As String) As Integer
     End Function
 
-    <DllImport("KERNEL32.DLL", CharSet:=CharSet.Auto)> _
+    <DllImport("KERNEL32.DLL", CharSet:=CharSet.Unicode)> _
     Public Shared Function GetPrivateProfileString( _
             ByVal lpAppName As String, _
             ByVal lpKeyName As String, _
@@ -25,7 +25,7 @@ Public Class IniUtil
             ByVal lpFileName As String) As Integer
     End Function
 
-    <DllImport("KERNEL32.DLL", CharSet:=CharSet.Auto)> _
+    <DllImport("KERNEL32.DLL", CharSet:=CharSet.Unicode)> _
     Public Shared Function GetPrivateProfileInt( _
             ByVal lpAppName As String, _
             ByVal lpKeyName As String, _
