@@ -1,5 +1,5 @@
 ''' <summary>
-''' The program's folder, its INI file and its error log, all named after the executable.
+''' The program's folder (where its assembly lies), its INI file and its error log, named after it.
 ''' </summary>
 Public Class PathInfo
 
@@ -8,7 +8,7 @@ Public Class PathInfo
     Private _Err As String
 
     Public Sub New(ByVal sExeName As String)
-        _Exe = Application.StartupPath
+        _Exe = System.IO.Path.GetDirectoryName(GetType(PathInfo).Assembly.Location)
         _Ini = FileUtil.CombinePath(_Exe, sExeName & ".ini")
         _Err = FileUtil.CombinePath(_Exe, sExeName & ".log")
     End Sub
