@@ -109,8 +109,10 @@ Friend Module Ui
                 If IsMessageBox(f) Then Messages.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f)))
             End If
             If _Steps.Count > 0 AndAlso _Steps.Peek().Key.Invoke(f) Then
-                ' The step leaves the queue first: its action may open a window that the next step answers.
-                _Steps.Dequeue().Value.Invoke(f)
+                ' The step runs after this tick, so that the timer ticks again while its action waits
+                ' for a window that the next step answers.
+                Dim oAction = _Steps.Dequeue().Value
+                f.BeginInvoke(New Action(Sub() oAction(f)))
                 Exit Sub
             End If
             If f.Modal AndAlso Now > _Seen(f).AddMilliseconds(300) Then
