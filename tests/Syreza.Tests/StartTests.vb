@@ -10,7 +10,6 @@ Public Class StartTests
         Dim bOption As Boolean
         Dim oHistory As New List(Of String)
         Ui.Run(Sub()
-                   Ui.DeleteIni()
                    Ui.When(Of FormVersion)(Sub(f)
                                                sLimit = f.lblLimit.Text
                                                f.btnOk.PerformClick()
@@ -20,7 +19,7 @@ Public Class StartTests
                                        f.btnSearchOption.PerformClick()
                                        f.cboSearch.Items.Add("りんご")
                                    End Sub)
-                   Ui.StartProgram(Sub(f)
+                   Ui.Restart(Sub(f)
                                        bOption = f.grpSerchOption.Enabled
                                        oHistory.AddRange(f.cboSearch.Items.Cast(Of String)())
                                    End Sub)

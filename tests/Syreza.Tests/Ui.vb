@@ -62,9 +62,16 @@ Friend Module Ui
     End Sub
 
     ''' <summary>
-    ''' Starts the program as its Main does, runs oBody once the main window shows, and closes it.
+    ''' Starts the program as its Main does, with no INI file, runs oBody once the main window shows,
+    ''' and closes it.
     ''' </summary>
     Public Sub StartProgram(oBody As Action(Of Global.Syreza.Form1), ParamArray sArgs() As String)
+        DeleteIni()
+        Restart(oBody, sArgs)
+    End Sub
+
+    ''' <summary> Starts the program again, with the INI file that the last run left. </summary>
+    Public Sub Restart(oBody As Action(Of Global.Syreza.Form1), ParamArray sArgs() As String)
         Messages.Clear()
         Dialogs.Clear()
         ' A new process starts without the short name that Init appends to.

@@ -8,7 +8,6 @@ Public Class WindowTests
         Dim sSaved As String = Nothing
         Dim bListDelete As Boolean = True
         Ui.Run(Sub()
-                   Ui.DeleteIni()
                    Ui.StartProgram(Sub(f)
                                        Ui.When(Of frmOption)(Sub(o)
                                                                  o.chkBackup.Checked = True
