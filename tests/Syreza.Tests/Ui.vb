@@ -74,7 +74,9 @@ Friend Module Ui
     Public Sub Restart(oBody As Action(Of Global.Syreza.Form1), ParamArray sArgs() As String)
         Messages.Clear()
         Dialogs.Clear()
-        ' A new process starts without the short name that Init appends to.
+        ' A new process starts with fresh shared state, and without the short name that Init appends to.
+        Global.Syreza.Setting = New Global.Syreza.clsSetting
+        Global.Syreza.tBgw = Nothing
         GetType(Global.Syreza.AppUtil).GetField("_ExeShortName", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).SetValue(Nothing, Nothing)
         [When](Of Global.Syreza.Form1)(Sub(f)
                                            Try

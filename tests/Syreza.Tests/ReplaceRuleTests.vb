@@ -1,0 +1,117 @@
+Imports Syreza
+
+''' <summary> The rules that replacing rests on: the preview, the refusals, and how documents are opened and saved. </summary>
+Public Class ReplaceRuleTests
+
+    Private Shared Sub Search(f As Form1, sText As String)
+        f.tabSyori.SelectedIndex = 0
+        f.cboSearch.Text = sText
+        f.btnSearch.PerformClick()
+    End Sub
+
+    ''' <summary> Replaces every hit with sReplace, answering the confirmation with oAnswer. </summary>
+    Private Shared Sub ReplaceAll(f As Form1, sReplace As String, Optional oAnswer As DialogResult = DialogResult.Yes)
+        f.lvwReplace.SelectAllItem()
+        f.cboReplace.Text = sReplace
+        Ui.Reply(oAnswer)
+        f.btnReplace.PerformClick()
+    End Sub
+
+    ''' <summary> "|" pairs replace by position and leave text that an earlier pair wrote alone; regex mode uses the groups. </summary>
+    <Fact>
+    Public Sub PreviewReplacesPairsOnceAndUsesRegexGroups()
+        Dim oPreview As New List(Of String)
+        Ui.Run(Sub() Ui.StartProgram(Sub(f)
+                                         Search(f, "a|b")
+                                         ReplaceAll(f, "b|c", DialogResult.No)
+                                         oPreview.Add(f.lvwReplace.Items(0).SubItems(5).Text)
+                                         f.chkRegEx.Checked = True
+                                         Search(f, "(\d+)円")
+                                         ReplaceAll(f, "$1 yen", DialogResult.No)
+                                         oPreview.Add(f.lvwReplace.Items(0).SubItems(5).Text)
+                                     End Sub, Docs.Make(Docs.Folder(), "a.docx", Docs.P("ab 120円"))))
+        Assert.Equal({"bc 120円", "ab 120 yen"}, oPreview)
+    End Sub
+
+    <Fact>
+    Public Sub SearchIsRefusedWithoutFilesTextOrAValidPattern()
+        Dim iHits As Integer = -1
+        Ui.Run(Sub()
+                   Ui.StartProgram(Sub(f) Search(f, "apple"))
+                   Ui.StartProgram(Sub(f)
+                                       Search(f, "")
+                                       f.chkRegEx.Checked = True
+                                       Search(f, "(apple")
+                                       iHits = f.lvwReplace.Items.Count
+                                   End Sub, Docs.Make(Docs.Folder(), "a.docx", Docs.P("apple")))
+               End Sub)
+        Assert.Equal("検索条件が入力されていません。", Ui.Messages(0))
+        Assert.Equal(2, Ui.Messages.Count)
+        Assert.Equal(0, iHits)
+    End Sub
+
+    <Fact>
+    Public Sub ReplaceIsRefusedWhenConditionsChangedPartsDifferOrNothingIsLeft()
+        Ui.Run(Sub() Ui.StartProgram(Sub(f)
+                                         Search(f, "a|b")
+                                         f.chkUpLow.Checked = True
+                                         ReplaceAll(f, "x|y")
+                                         f.chkUpLow.Checked = False
+                                         ReplaceAll(f, "x")
+                                         ReplaceAll(f, "x|y")
+                                         ReplaceAll(f, "x|y")
+                                     End Sub, Docs.Make(Docs.Folder(), "a.docx", Docs.P("ab"))))
+        Assert.Equal({"検索条件と検索結果が一致しません。再度検索してください。", "検索と置換のキーワードの数が一致しません。",
+                      "1 件置換しますがよろしいですか？", "置換が完了しました。", "置換対象がありません。"}, Ui.Messages)
+    End Sub
+
+    ''' <summary>
+    ''' With the backup option a dated copy is kept; a read-only document is refused, or with its option
+    ''' written to name_Replace.docx, and stays as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub ReplaceBacksUpAndKeepsReadOnlyDocuments()
+        Dim sDir = Docs.Folder()
+        Dim sWritable = Docs.Make(sDir, "w.docx", Docs.P("apple"))
+        Dim sReadOnly = Docs.Make(sDir, "r.docx", Docs.P("apple"))
+        File.SetAttributes(sReadOnly, FileAttributes.ReadOnly)
+        Dim oRefused As New List(Of String)
+        Dim sMessage As String = Nothing
+        Ui.Run(Sub()
+                   Ui.StartProgram(Sub(f)
+                                       Search(f, "apple")
+                                       ReplaceAll(f, "pear")
+                                       oRefused.AddRange(From i As ListViewItem In f.lvwReplace.Items Where i.BackColor = C_ROW_ERROR Select i.SubItems(2).Text)
+                                   End Sub, sDir)
+                   sMessage = Ui.Messages.Last()
+                   Setting.chkBackup = True
+                   Setting.chkReadOnlyRep = True
+                   IniUtil.Set_OptionSetting(Setting, Ui.Ini)
+                   Ui.Restart(Sub(f)
+                                  Search(f, "pear|apple")
+                                  ReplaceAll(f, "plum|plum")
+                              End Sub, sDir)
+               End Sub)
+        Assert.Equal({"r.docx"}, oRefused)
+        Assert.StartsWith("いくつかの置換に失敗しました。", sMessage)
+        Assert.Equal({"apple"}, Docs.Texts(sReadOnly))
+        Assert.Equal({"plum"}, Docs.Texts(Path.Combine(sDir, "r_Replace.docx")))
+        Assert.Equal({"plum"}, Docs.Texts(sWritable))
+        Assert.Equal({"pear"}, Docs.Texts(Directory.GetFiles(sDir, "w_*.docx").Single()))
+    End Sub
+
+    ''' <summary> A text box inside a group is found, replaced and stays in its group. </summary>
+    <Fact>
+    Public Sub ReplaceReachesATextBoxInAGroup()
+        Dim sPath = Docs.Make(Docs.Folder(), "g.docx", Docs.Group("Group 1", {"Box A", "apple"}, {"Box B", "kiwi"}))
+        Dim oRows As New List(Of String)
+        Ui.Run(Sub() Ui.StartProgram(Sub(f)
+                                         Search(f, "apple")
+                                         oRows.AddRange(f.lvwReplace.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(3).Text))
+                                         ReplaceAll(f, "pear")
+                                     End Sub, sPath))
+        Assert.Equal({"[Box A]"}, oRows)
+        Assert.Equal({"pear", "kiwi"}, Docs.Texts(sPath))
+    End Sub
+
+End Class
