@@ -1,7 +1,7 @@
 Imports System.IO.Compression
 Imports System.Text.RegularExpressions
 
-''' <summary> Makes small .docx files as Word writes them, and reads their text back. </summary>
+''' <summary> Makes small .docx and .xlsx files as Office writes them, and reads a document's text back. </summary>
 Friend Module Docs
 
     Private Const NS As String = "xmlns:w=""http://schemas.openxmlformats.org/wordprocessingml/2006/main"" xmlns:wp=""http://schemas.openxmlformats.org/drawingml/2006/wordprocessingDrawing"" xmlns:a=""http://schemas.openxmlformats.org/drawingml/2006/main"" xmlns:wps=""http://schemas.microsoft.com/office/word/2010/wordprocessingShape"" xmlns:wpg=""http://schemas.microsoft.com/office/word/2010/wordprocessingGroup"""
@@ -43,11 +43,30 @@ Friend Module Docs
     End Function
 
     Public Function Make(sDir As String, sName As String, ParamArray sBody() As String) As String
-        Dim sPath = Path.Combine(sDir, sName)
+        Return Zip(Path.Combine(sDir, sName), "word/document.xml", "application/vnd.openxmlformats-officedocument.wordprocessingml.document.main+xml",
+                   "<w:document " & NS & "><w:body>" & String.Concat(sBody) & "<w:sectPr/></w:body></w:document>")
+    End Function
+
+    ''' <summary> A workbook of one sheet; each row is given from column A, "" leaves a cell empty. </summary>
+    Public Function Workbook(sDir As String, sName As String, ParamArray sRows()() As String) As String
+        Dim sPath = Zip(Path.Combine(sDir, sName), "xl/workbook.xml", "application/vnd.openxmlformats-officedocument.spreadsheetml.sheet.main+xml",
+                        "<workbook xmlns=""http://schemas.openxmlformats.org/spreadsheetml/2006/main"" xmlns:r=""http://schemas.openxmlformats.org/officeDocument/2006/relationships""><sheets><sheet name=""Sheet1"" sheetId=""1"" r:id=""rId1""/></sheets></workbook>")
+        Using oZip = ZipFile.Open(sPath, ZipArchiveMode.Update)
+            Write(oZip, "xl/_rels/workbook.xml.rels", "<Relationships xmlns=""http://schemas.openxmlformats.org/package/2006/relationships""><Relationship Id=""rId1"" Type=""http://schemas.openxmlformats.org/officeDocument/2006/relationships/worksheet"" Target=""worksheets/sheet1.xml""/></Relationships>")
+            Write(oZip, "xl/worksheets/sheet1.xml", "<worksheet xmlns=""http://schemas.openxmlformats.org/spreadsheetml/2006/main""><sheetData>" &
+                  String.Concat(sRows.Select(Function(r, i) "<row r=""" & (i + 1) & """>" & String.Concat(r.Select(Function(c, j) If(c = "", "", "<c r=""" & ChrW(65 + j) & (i + 1) & """ t=""inlineStr""><is><t>" & c & "</t></is></c>"))) & "</row>")) &
+                  "</sheetData></worksheet>")
+        End Using
+        Return sPath
+    End Function
+
+    ''' <summary> An Office package whose main part sMain, of content type sType, holds sXml. </summary>
+    Private Function Zip(sPath As String, sMain As String, sType As String, sXml As String) As String
         Using oZip = ZipFile.Open(sPath, ZipArchiveMode.Create)
-            Write(oZip, "[Content_Types].xml", "<Types xmlns=""http://schemas.openxmlformats.org/package/2006/content-types""><Default Extension=""rels"" ContentType=""application/vnd.openxmlformats-package.relationships+xml""/><Default Extension=""xml"" ContentType=""application/xml""/><Override PartName=""/word/document.xml"" ContentType=""application/vnd.openxmlformats-officedocument.wordprocessingml.document.main+xml""/></Types>")
-            Write(oZip, "_rels/.rels", "<Relationships xmlns=""http://schemas.openxmlformats.org/package/2006/relationships""><Relationship Id=""rId1"" Type=""http://schemas.openxmlformats.org/officeDocument/2006/relationships/officeDocument"" Target=""word/document.xml""/></Relationships>")
-            Write(oZip, "word/document.xml", "<w:document " & NS & "><w:body>" & String.Concat(sBody) & "<w:sectPr/></w:body></w:document>")
+            Write(oZip, "[Content_Types].xml", "<Types xmlns=""http://schemas.openxmlformats.org/package/2006/content-types""><Default Extension=""rels"" ContentType=""application/vnd.openxmlformats-package.relationships+xml""/><Default Extension=""xml"" ContentType=""application/xml""/><Override PartName=""/" & sMain & """ ContentType=""" & sType & """/>" &
+                  If(sMain.StartsWith("xl"), "<Override PartName=""/xl/worksheets/sheet1.xml"" ContentType=""application/vnd.openxmlformats-officedocument.spreadsheetml.worksheet+xml""/>", "") & "</Types>")
+            Write(oZip, "_rels/.rels", "<Relationships xmlns=""http://schemas.openxmlformats.org/package/2006/relationships""><Relationship Id=""rId1"" Type=""http://schemas.openxmlformats.org/officeDocument/2006/relationships/officeDocument"" Target=""" & sMain & """/></Relationships>")
+            Write(oZip, sMain, sXml)
         End Using
         Return sPath
     End Function

@@ -51,9 +51,20 @@ Friend Module Ui
         If oError IsNot Nothing Then Throw New Exception(oError.ToString(), oError)
     End Sub
 
-    ''' <summary> When a window of type T shows, acts on it. </summary>
-    Public Sub [When](Of T As Form)(oAction As Action(Of T))
-        _Steps.Enqueue(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(Function(f) TypeOf f Is T, Sub(f) oAction(CType(f, T))))
+    ''' <summary> When a window of type T shows (a modal one, if bModal), acts on it. </summary>
+    Public Sub [When](Of T As Form)(oAction As Action(Of T), Optional bModal As Boolean = False)
+        _Steps.Enqueue(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(Function(f) TypeOf f Is T AndAlso (f.Modal OrElse Not bModal), Sub(f) oAction(CType(f, T))))
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next file or folder dialog as a user would: types sName (if any) into its file name
+    ''' box and presses its Open or OK button.
+    ''' </summary>
+    Public Sub Choose(Optional sName As String = Nothing)
+        [When](Of Form)(Sub(d)
+                            If sName IsNot Nothing Then d.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = sName
+                            d.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "OK").PerformClick()
+                        End Sub, True)
     End Sub
 
     ''' <summary> Answers the next message box with oResult. </summary>
