@@ -12,6 +12,7 @@ Friend Module Ui
     Private WithEvents _Timer As Timer
     Private ReadOnly _Steps As New Queue(Of KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form)))
     Private ReadOnly _Seen As New Dictionary(Of Form, Date)
+    Private _Failure As Exception
 
     ''' <summary> The text of every message box, and the type of every modal window, shown since the start. </summary>
     Public ReadOnly Messages As New List(Of String)
@@ -43,6 +44,8 @@ Friend Module Ui
                       Catch ex As Exception
                           oError = ex
                       Finally
+                          If oError Is Nothing Then oError = _Failure
+                          _Failure = Nothing
                           _Steps.Clear()
                           oDone.Set()
                       End Try
@@ -132,7 +135,13 @@ Friend Module Ui
                 ' The step runs after this tick, so that the timer ticks again while its action waits
                 ' for a window that the next step answers.
                 Dim oAction = _Steps.Dequeue().Value
-                f.BeginInvoke(New Action(Sub() oAction(f)))
+                f.BeginInvoke(New Action(Sub()
+                                             Try
+                                                 oAction(f)
+                                             Catch ex As Exception
+                                                 If _Failure Is Nothing Then _Failure = ex
+                                             End Try
+                                         End Sub))
                 Exit Sub
             End If
             If f.Modal AndAlso Now > _Seen(f).AddMilliseconds(300) Then

@@ -46,8 +46,8 @@ Public Class WordJobTests
                                          oRows.AddRange(Rows(f))
                                          oRows.Add(f.tssLabel.Text)
                                      End Sub, Sample()))
-        Assert.Equal({"a.docx|1 ページ 1 行|Apple pie", "a.docx|1 ページ 6 行|last ａｐｐｌｅ", "a.docx|[Text Box 1]|box apple" & vbCr,
-                      "a.docx|[Table 1,R1C1]|りんご apple", "b.docx|1 ページ 1 行|banana apple", "検索を終了しました。[件数：5]"}, oRows)
+        Assert.Equal("a.docx|1 ページ 1 行|Apple pie/a.docx|1 ページ 6 行|last ａｐｐｌｅ/a.docx|[Text Box 1]|box apple" & vbCr &
+                     "/a.docx|[Table 1,R1C1]|りんご apple/b.docx|1 ページ 1 行|banana apple/検索を終了しました。[件数：5]", String.Join("/", oRows))
     End Sub
 
     ''' <summary> Case, width, the places searched, the direction and several conditions. </summary>
@@ -90,7 +90,7 @@ Public Class WordJobTests
                                      End Sub, sDir))
         Assert.Equal({"4 件置換しますがよろしいですか？", "置換が完了しました。"}, Ui.Messages)
         Assert.Equal({True, False, True, True, True}, oColours)
-        Assert.Equal({"pear pie", "no fruit", "りんご pear", "x", "y", "z", "box pear", "last ａｐｐｌｅ"}, Docs.Texts(Path.Combine(sDir, "a.docx")))
+        Assert.Equal("pear pie|no fruit|りんご pear|x|y|z|box pear|last ａｐｐｌｅ", String.Join("|", Docs.Texts(Path.Combine(sDir, "a.docx"))))
         Assert.Equal({"banana pear"}, Docs.Texts(Path.Combine(sDir, "sub", "b.docx")))
     End Sub
 
