@@ -15,7 +15,6 @@ Namespace Excel
 
         Public ReadOnly Property Workbooks As New Workbooks
         Public Property EnableEvents As Boolean = True
-        Public Property DisplayAlerts As Boolean = True
 
         ''' <summary> Showing Excel prints the used cells of each sheet, tab-separated. </summary>
         Public Property Visible As Boolean

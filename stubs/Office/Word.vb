@@ -41,7 +41,7 @@ Namespace Word
         End Property
 
         ''' <summary> Closes every document without saving. </summary>
-        Public Sub Quit(Optional SaveChanges As Object = Nothing)
+        Public Sub Quit()
             For Each oDoc As Document In Documents.Items.ToArray()
                 oDoc.Close()
             Next
@@ -85,12 +85,6 @@ Namespace Word
             Items.Add(oNew)
             Return oNew
         End Function
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Items.Count
-            End Get
-        End Property
 
         Public Function Item(Index As Integer) As Document
             If Index < 1 OrElse Index > Items.Count Then Throw New COMException("The requested member of the collection does not exist.")

@@ -8,8 +8,7 @@ Public Class ExcelJobTests
         Dim oOut As New StringWriter
         Dim sClipboard As String = Nothing
         Ui.Run(Sub() Ui.StartProgram(Sub(f)
-                                         f.cboSearch.Text = "apple"
-                                         f.btnSearch.PerformClick()
+                                         Ui.Search(f, "apple")
                                          Clipboard.SetText("mine")
                                          Dim oConsole = Console.Out
                                          Console.SetOut(oOut)

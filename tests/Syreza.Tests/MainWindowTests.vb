@@ -7,14 +7,6 @@ Public Class MainWindowTests
         oControl.GetType().GetMethod(sMethod, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(oControl, {oArgs})
     End Sub
 
-    Private Shared Sub SearchAndReplaceAll(f As Form1)
-        f.tabSyori.SelectedIndex = 0
-        f.btnSearch.PerformClick()
-        f.lvwReplace.SelectAllItem()
-        Ui.Reply(DialogResult.Yes)
-        f.btnReplace.PerformClick()
-    End Sub
-
     ''' <summary> The four presets fill both boxes from the option lists; kana converts both ways and the lists come back whole. </summary>
     <Fact>
     Public Sub PresetsConvertKanaBothWaysAndTheListsSurviveARestart()
@@ -30,10 +22,12 @@ Public Class MainWindowTests
                                    End Sub)
                    Ui.Restart(Sub(f)
                                   f.mnuWkana.PerformClick()
-                                  SearchAndReplaceAll(f)
+                                  Ui.Search(f, f.cboSearch.Text)
+                                  Ui.ReplaceAll(f, f.cboReplace.Text)
                                   oTexts.AddRange(Docs.Texts(sPath))
                                   f.mnuSkana.PerformClick()
-                                  SearchAndReplaceAll(f)
+                                  Ui.Search(f, f.cboSearch.Text)
+                                  Ui.ReplaceAll(f, f.cboReplace.Text)
                                   oTexts.AddRange(Docs.Texts(sPath))
                                   oBoxes.Add(If(Setting.txtWkana = clsSetting.C_WKANA AndAlso Setting.txtSkana = clsSetting.C_SKANA, "whole", ""))
                               End Sub, sPath)
@@ -54,8 +48,7 @@ Public Class MainWindowTests
                                          f.lvwSearch.Items(0).Selected = True
                                          f.mnuCopy.PerformClick()
                                          oClips.Add(Clipboard.GetText())
-                                         f.cboSearch.Text = "apple"
-                                         f.btnSearch.PerformClick()
+                                         Ui.Search(f, "apple")
                                          f.lvwReplace.Items(1).Selected = True
                                          Raise(f.lvwReplace, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.C))
                                          oClips.Add(Clipboard.GetText())

@@ -3,31 +3,17 @@ Imports Syreza
 ''' <summary> The rules that replacing rests on: the preview, the refusals, and how documents are opened and saved. </summary>
 Public Class ReplaceRuleTests
 
-    Private Shared Sub Search(f As Form1, sText As String)
-        f.tabSyori.SelectedIndex = 0
-        f.cboSearch.Text = sText
-        f.btnSearch.PerformClick()
-    End Sub
-
-    ''' <summary> Replaces every hit with sReplace, answering the confirmation with oAnswer. </summary>
-    Private Shared Sub ReplaceAll(f As Form1, sReplace As String, Optional oAnswer As DialogResult = DialogResult.Yes)
-        f.lvwReplace.SelectAllItem()
-        f.cboReplace.Text = sReplace
-        Ui.Reply(oAnswer)
-        f.btnReplace.PerformClick()
-    End Sub
-
     ''' <summary> "|" pairs replace by position and leave text that an earlier pair wrote alone; regex mode uses the groups. </summary>
     <Fact>
     Public Sub PreviewReplacesPairsOnceAndUsesRegexGroups()
         Dim oPreview As New List(Of String)
         Ui.Run(Sub() Ui.StartProgram(Sub(f)
-                                         Search(f, "a|b")
-                                         ReplaceAll(f, "b|c", DialogResult.No)
+                                         Ui.Search(f, "a|b")
+                                         Ui.ReplaceAll(f, "b|c", DialogResult.No)
                                          oPreview.Add(f.lvwReplace.Items(0).SubItems(5).Text)
                                          f.chkRegEx.Checked = True
-                                         Search(f, "(\d+)円")
-                                         ReplaceAll(f, "$1 yen", DialogResult.No)
+                                         Ui.Search(f, "(\d+)円")
+                                         Ui.ReplaceAll(f, "$1 yen", DialogResult.No)
                                          oPreview.Add(f.lvwReplace.Items(0).SubItems(5).Text)
                                      End Sub, Docs.Make(Docs.Folder(), "a.docx", Docs.P("ab 120円"))))
         Assert.Equal({"bc 120円", "ab 120 yen"}, oPreview)
@@ -37,11 +23,11 @@ Public Class ReplaceRuleTests
     Public Sub SearchIsRefusedWithoutFilesTextOrAValidPattern()
         Dim iHits As Integer = -1
         Ui.Run(Sub()
-                   Ui.StartProgram(Sub(f) Search(f, "apple"))
+                   Ui.StartProgram(Sub(f) Ui.Search(f, "apple"))
                    Ui.StartProgram(Sub(f)
-                                       Search(f, "")
+                                       Ui.Search(f, "")
                                        f.chkRegEx.Checked = True
-                                       Search(f, "(apple")
+                                       Ui.Search(f, "(apple")
                                        iHits = f.lvwReplace.Items.Count
                                    End Sub, Docs.Make(Docs.Folder(), "a.docx", Docs.P("apple")))
                End Sub)
@@ -53,13 +39,13 @@ Public Class ReplaceRuleTests
     <Fact>
     Public Sub ReplaceIsRefusedWhenConditionsChangedPartsDifferOrNothingIsLeft()
         Ui.Run(Sub() Ui.StartProgram(Sub(f)
-                                         Search(f, "a|b")
+                                         Ui.Search(f, "a|b")
                                          f.chkUpLow.Checked = True
-                                         ReplaceAll(f, "x|y")
+                                         Ui.ReplaceAll(f, "x|y")
                                          f.chkUpLow.Checked = False
-                                         ReplaceAll(f, "x")
-                                         ReplaceAll(f, "x|y")
-                                         ReplaceAll(f, "x|y")
+                                         Ui.ReplaceAll(f, "x")
+                                         Ui.ReplaceAll(f, "x|y")
+                                         Ui.ReplaceAll(f, "x|y")
                                      End Sub, Docs.Make(Docs.Folder(), "a.docx", Docs.P("ab"))))
         Assert.Equal({"検索条件と検索結果が一致しません。再度検索してください。", "検索と置換のキーワードの数が一致しません。",
                       "1 件置換しますがよろしいですか？", "置換が完了しました。", "置換対象がありません。"}, Ui.Messages)
@@ -79,8 +65,8 @@ Public Class ReplaceRuleTests
         Dim sMessage As String = Nothing
         Ui.Run(Sub()
                    Ui.StartProgram(Sub(f)
-                                       Search(f, "apple")
-                                       ReplaceAll(f, "pear")
+                                       Ui.Search(f, "apple")
+                                       Ui.ReplaceAll(f, "pear")
                                        oRefused.AddRange(From i As ListViewItem In f.lvwReplace.Items Where i.BackColor = C_ROW_ERROR Select i.SubItems(2).Text)
                                    End Sub, sDir)
                    sMessage = Ui.Messages.Last()
@@ -88,8 +74,8 @@ Public Class ReplaceRuleTests
                    Setting.chkReadOnlyRep = True
                    IniUtil.Set_OptionSetting(Setting, Ui.Ini)
                    Ui.Restart(Sub(f)
-                                  Search(f, "pear|apple")
-                                  ReplaceAll(f, "plum|plum")
+                                  Ui.Search(f, "pear|apple")
+                                  Ui.ReplaceAll(f, "plum|plum")
                               End Sub, sDir)
                End Sub)
         Assert.Equal({"r.docx"}, oRefused)
@@ -106,9 +92,9 @@ Public Class ReplaceRuleTests
         Dim sPath = Docs.Make(Docs.Folder(), "g.docx", Docs.Group("Group 1", {"Box A", "apple"}, {"Box B", "kiwi"}))
         Dim oRows As New List(Of String)
         Ui.Run(Sub() Ui.StartProgram(Sub(f)
-                                         Search(f, "apple")
+                                         Ui.Search(f, "apple")
                                          oRows.AddRange(f.lvwReplace.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(3).Text))
-                                         ReplaceAll(f, "pear")
+                                         Ui.ReplaceAll(f, "pear")
                                      End Sub, sPath))
         Assert.Equal({"[Box A]"}, oRows)
         Assert.Equal({"pear", "kiwi"}, Docs.Texts(sPath))

@@ -102,6 +102,21 @@ Friend Module Ui
         Global.Syreza.My.MyProject.Application.Run(sArgs)
     End Sub
 
+    ''' <summary> Searches the listed documents for sText from the search tab, as a user would. </summary>
+    Public Sub Search(f As Global.Syreza.Form1, sText As String)
+        f.tabSyori.SelectedIndex = 0
+        f.cboSearch.Text = sText
+        f.btnSearch.PerformClick()
+    End Sub
+
+    ''' <summary> Replaces every hit with sReplace, answering the confirmation with oAnswer. </summary>
+    Public Sub ReplaceAll(f As Global.Syreza.Form1, sReplace As String, Optional oAnswer As DialogResult = DialogResult.Yes)
+        f.lvwReplace.SelectAllItem()
+        f.cboReplace.Text = sReplace
+        Reply(oAnswer)
+        f.btnReplace.PerformClick()
+    End Sub
+
     Public Sub DeleteIni()
         File.Delete(Ini)
         File.Delete(Path.ChangeExtension(Application.ExecutablePath, ".ini"))

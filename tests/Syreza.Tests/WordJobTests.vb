@@ -17,12 +17,6 @@ Public Class WordJobTests
         Return f.lvwReplace.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(2).Text & "|" & i.SubItems(3).Text & "|" & i.SubItems(4).Text).ToList()
     End Function
 
-    Private Shared Sub Search(f As Form1, sText As String)
-        f.tabSyori.SelectedIndex = 0
-        f.cboSearch.Text = sText
-        f.btnSearch.PerformClick()
-    End Sub
-
     <Fact>
     Public Sub AddDocumentsFromTheCommandLineAndByDropping()
         Dim sDir = Sample()
@@ -42,7 +36,7 @@ Public Class WordJobTests
     Public Sub SearchFindsBodyTableAndShapeTextWithItsPlace()
         Dim oRows As New List(Of String)
         Ui.Run(Sub() Ui.StartProgram(Sub(f)
-                                         Search(f, "apple")
+                                         Ui.Search(f, "apple")
                                          oRows.AddRange(Rows(f))
                                          oRows.Add(f.tssLabel.Text)
                                      End Sub, Sample()))
@@ -57,18 +51,18 @@ Public Class WordJobTests
         Dim oBackwards As New List(Of String)
         Ui.Run(Sub() Ui.StartProgram(Sub(f)
                                          f.chkUpLow.Checked = True
-                                         Search(f, "apple")
+                                         Ui.Search(f, "apple")
                                          oCounts.Add(f.lvwReplace.Items.Count)
                                          f.chkUpLow.Checked = False
                                          f.chkWide.Checked = True
-                                         Search(f, "apple")
+                                         Ui.Search(f, "apple")
                                          oCounts.Add(f.lvwReplace.Items.Count)
                                          f.chkSearchShape.Checked = False
                                          f.chkSearchTable.Checked = False
-                                         Search(f, "apple")
+                                         Ui.Search(f, "apple")
                                          oCounts.Add(f.lvwReplace.Items.Count)
                                          f.cboUpDown.SelectedIndex = 1
-                                         Search(f, "pie|fruit")
+                                         Ui.Search(f, "pie|fruit")
                                          oBackwards.AddRange(Rows(f))
                                      End Sub, Sample()))
         Assert.Equal({4, 4, 2}, oCounts)
@@ -80,7 +74,7 @@ Public Class WordJobTests
         Dim sDir = Sample()
         Dim oColours As New List(Of Boolean)
         Ui.Run(Sub() Ui.StartProgram(Sub(f)
-                                         Search(f, "apple")
+                                         Ui.Search(f, "apple")
                                          f.lvwReplace.SelectAllItem()
                                          f.lvwReplace.Items(1).Selected = False
                                          f.cboReplace.Text = "pear"
@@ -98,7 +92,7 @@ Public Class WordJobTests
     Public Sub OpenSelectsTheHitInWord()
         Dim oOut As New StringWriter
         Ui.Run(Sub() Ui.StartProgram(Sub(f)
-                                         Search(f, "りんご")
+                                         Ui.Search(f, "りんご")
                                          f.lvwReplace.Items(0).Selected = True
                                          Dim oConsole = Console.Out
                                          Console.SetOut(oOut)
@@ -121,7 +115,7 @@ Public Class WordJobTests
         Dim iHits As Integer
         Ui.Run(Sub() Ui.StartProgram(Sub(f)
                                          Ui.When(Of frmDialog)(Sub(d) d.btnCancel.PerformClick())
-                                         Search(f, "apple")
+                                         Ui.Search(f, "apple")
                                          sStatus = f.tssLabel.Text
                                          iHits = f.lvwReplace.Items.Count
                                      End Sub, sDir))
