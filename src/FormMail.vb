@@ -15,22 +15,22 @@ Public Class FormMail
     Friend WithEvents btnCancel As New Button
 
     Public Sub New()
-        Me.ClientSize = New Size(360, 330)
-        lblMessage.SetBounds(12, 12, 336, 84)
-        lblTo.SetBounds(12, 104, 60, 16)
+        Me.ClientSize = New Size(360, 350)
+        lblMessage.SetBounds(12, 12, 336, 104)
+        lblTo.SetBounds(12, 124, 60, 16)
         lblTo.Text = "宛先"
-        txtTo.SetBounds(76, 100, 272, 19)
+        txtTo.SetBounds(76, 120, 272, 19)
         txtTo.ReadOnly = True
-        lblSubject.SetBounds(12, 128, 60, 16)
+        lblSubject.SetBounds(12, 148, 60, 16)
         lblSubject.Text = "件名"
-        txtSubject.SetBounds(76, 124, 272, 19)
-        txtBody.SetBounds(12, 150, 336, 140)
+        txtSubject.SetBounds(76, 144, 272, 19)
+        txtBody.SetBounds(12, 170, 336, 140)
         txtBody.Multiline = True
         txtBody.AcceptsReturn = True
         txtBody.ScrollBars = ScrollBars.Vertical
-        btnSend.SetBounds(192, 298, 75, 23)
+        btnSend.SetBounds(192, 318, 75, 23)
         btnSend.Text = "送信(&S)"
-        btnCancel.SetBounds(273, 298, 75, 23)
+        btnCancel.SetBounds(273, 318, 75, 23)
         btnCancel.Text = "閉じる"
         Me.Controls.AddRange(New Control() {lblMessage, lblTo, txtTo, lblSubject, txtSubject, txtBody, btnSend, btnCancel})
     End Sub
