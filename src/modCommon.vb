@@ -1,5 +1,3 @@
-Imports System.Text.RegularExpressions
-
 ''' <summary>
 ''' State shared by Form1, clsSearch, clsReplace and frmOption: the options, the hand-over from the
 ''' main window to the search and replace loops, the compiled search pattern and the last folders.
@@ -55,7 +53,7 @@ Public Module modCommon
     Public Setting As New clsSetting
     Public tBgw As typeBgw
     Public typWord As typeWordFile
-    Public oRegExp As Regex
+    Public oRegExp As System.Text.RegularExpressions.Regex
 
     ' 前回のフォルダ
     Public sWordDir As String
@@ -73,14 +71,14 @@ Public Module modCommon
     ''' <param name="bRegEx">True=正規表現</param>
     Public Sub Make_Regex(ByVal sSearch As String, ByVal bWide As Boolean, ByVal bUpLow As Boolean, _
                           ByVal bMultiLine As Boolean, ByVal bRegEx As Boolean)
-        Dim oOptions As RegexOptions = RegexOptions.None
+        Dim oOptions As System.Text.RegularExpressions.RegexOptions = System.Text.RegularExpressions.RegexOptions.None
 
         If Not bRegEx Then sSearch = CheckUtil.Make_Pattern(sSearch, bWide)
-        If Not bUpLow Then oOptions = oOptions Or RegexOptions.IgnoreCase
-        If bMultiLine Then oOptions = oOptions Or RegexOptions.Multiline
+        If Not bUpLow Then oOptions = oOptions Or System.Text.RegularExpressions.RegexOptions.IgnoreCase
+        If bMultiLine Then oOptions = oOptions Or System.Text.RegularExpressions.RegexOptions.Multiline
 
         ' An invalid pattern throws ArgumentException here, and the callers show it.
-        oRegExp = New Regex(sSearch, oOptions)
+        oRegExp = New System.Text.RegularExpressions.Regex(sSearch, oOptions)
     End Sub
 
 End Module

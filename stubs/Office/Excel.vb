@@ -2,9 +2,6 @@
 ' Workbooks.Open reads .xlsx and .xls through ExcelDataReader; Add makes an empty workbook. Only the
 ' members that Syreza calls late-bound are here; formats, colours and column widths are kept but
 ' have nothing to show on. What Excel would show on screen is written to stdout, a row a line.
-Imports System.IO
-Imports System.Runtime.InteropServices
-Imports ExcelDataReader
 
 Namespace Excel
 

@@ -2,14 +2,6 @@
 ' It opens and saves .docx files through DocumentFormat.OpenXml and offers only the members that
 ' Syreza calls late-bound. A .doc file, or a file it can't read, fails to open. Grouping and
 ' ungrouping of shapes live in memory only. What Word would show on screen is written to stdout.
-Imports System.IO
-Imports System.Runtime.InteropServices
-Imports DocumentFormat.OpenXml
-Imports DocumentFormat.OpenXml.Packaging
-Imports W = DocumentFormat.OpenXml.Wordprocessing
-Imports DW = DocumentFormat.OpenXml.Drawing.Wordprocessing
-Imports WPS = DocumentFormat.OpenXml.Office2010.Word.DrawingShape
-Imports WPG = DocumentFormat.OpenXml.Office2010.Word.DrawingGroup
 
 Namespace Word
 

@@ -1,6 +1,3 @@
-Imports System.IO.Compression
-Imports System.Text.RegularExpressions
-
 ''' <summary> Makes small .docx and .xlsx files as Office writes them, and reads a document's text back. </summary>
 Friend Module Docs
 

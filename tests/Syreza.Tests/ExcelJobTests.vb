@@ -1,5 +1,3 @@
-Imports Syreza
-
 ''' <summary> Jobs 6 and 7: the result list exported to Excel, and search and replace pairs loaded from an Excel template. </summary>
 Public Class ExcelJobTests
 

@@ -1,5 +1,3 @@
-Imports Syreza
-
 ''' <summary> Jobs 8 to 14: the main window's own work, without Office except where a job replaces text. </summary>
 Public Class MainWindowTests
 

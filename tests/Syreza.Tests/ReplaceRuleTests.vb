@@ -1,5 +1,3 @@
-Imports Syreza
-
 ''' <summary> The rules that replacing rests on: the preview, the refusals, and how documents are opened and saved. </summary>
 Public Class ReplaceRuleTests
 

@@ -1,5 +1,3 @@
-Imports Syreza
-
 ''' <summary> The rules that search and replace rest on. </summary>
 Public Class RuleTests
 

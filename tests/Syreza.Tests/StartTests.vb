@@ -1,5 +1,3 @@
-Imports Syreza
-
 ''' <summary> Job 1: the start, with the trial check in force, and the settings kept in the INI file. </summary>
 Public Class StartTests
 

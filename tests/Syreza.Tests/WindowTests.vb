@@ -1,5 +1,3 @@
-Imports Syreza
-
 ''' <summary> Jobs 11 and 12: the options window and the version window, opened from the main window's menus. </summary>
 Public Class WindowTests
 

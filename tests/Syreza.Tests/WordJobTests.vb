@@ -1,5 +1,3 @@
-Imports Syreza
-
 ''' <summary> Jobs 2 to 5: documents added, searched, replaced and opened through Word, and the progress window's cancel. </summary>
 Public Class WordJobTests
 
