@@ -28,7 +28,7 @@ Namespace Word
                         Console.WriteLine(oPara.Range.Text.TrimEnd(ChrW(13), ChrW(7)))
                     Next
                 Next
-                Console.WriteLine("[Word] Selection: " & Selection.Text)
+                Console.WriteLine("[Word] Selection: " & If(Selection.Shape Is Nothing, "", "[" & Selection.Shape.Name & "] ") & Selection.Text)
             End Set
         End Property
 
@@ -543,23 +543,23 @@ Namespace Word
     ''' <summary> The selected range or shape of the active document. </summary>
     Public Class Selection
         Private _Range As Range
-        Private _Shape As Shape
+        Friend Shape As Shape
 
         Friend Sub SetTo(oRange As Range, oShape As Shape)
             _Range = oRange
-            _Shape = oShape
+            Shape = oShape
         End Sub
 
         Public ReadOnly Property Text As String
             Get
-                If _Shape IsNot Nothing Then Return "[" & _Shape.Name & "] " & _Shape.TextFrame.TextRange.Text
+                If Shape IsNot Nothing Then Return Shape.TextFrame.TextRange.Text
                 Return If(_Range?.Text, "")
             End Get
         End Property
 
         Public ReadOnly Property Font As Font
             Get
-                If _Shape IsNot Nothing Then Return _Shape.TextFrame.TextRange.Font
+                If Shape IsNot Nothing Then Return Shape.TextFrame.TextRange.Font
                 Return New Font(If(_Range?.Runs(), New List(Of W.Run)))
             End Get
         End Property

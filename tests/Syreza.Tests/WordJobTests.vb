@@ -15,19 +15,28 @@ Public Class WordJobTests
         Return f.lvwReplace.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(2).Text & "|" & i.SubItems(3).Text & "|" & i.SubItems(4).Text).ToList()
     End Function
 
+    ''' <summary> From the command line, by dropping, and through the File menu's file and folder dialogs; no duplicates. </summary>
     <Fact>
-    Public Sub AddDocumentsFromTheCommandLineAndByDropping()
+    Public Sub AddDocumentsFromTheCommandLineDroppingAndTheFileMenu()
         Dim sDir = Sample()
-        Dim sNew = Docs.Make(Docs.Folder(), "c.docx", Docs.P("c"))
+        Dim sDropped = Docs.Make(Docs.Folder(), "c.docx", Docs.P("c"))
+        Dim sChosen = Docs.Make(Docs.Folder(), "d.docx", Docs.P("d"))
+        Dim sFolder = Docs.Folder()
+        Docs.Make(sFolder, "e.docx", Docs.P("e"))
         Dim oFiles As New List(Of String)
         Ui.Run(Sub()
                    Ui.StartProgram(Sub(f)
-                                       Dim oData As New DataObject(DataFormats.FileDrop, {Path.Combine(sDir, "a.docx"), sNew, Path.Combine(sDir, "notes.txt")})
+                                       Dim oData As New DataObject(DataFormats.FileDrop, {Path.Combine(sDir, "a.docx"), sDropped, Path.Combine(sDir, "notes.txt")})
                                        GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f.lvwSearch, {New DragEventArgs(oData, 0, 0, 0, DragDropEffects.All, DragDropEffects.All)})
+                                       Ui.Choose("""" & sChosen & """ """ & sDropped & """")
+                                       f.mnuFileBrows.PerformClick()
+                                       sWordDir = sFolder
+                                       Ui.Choose()
+                                       f.mnuFolderBrows.PerformClick()
                                        oFiles.AddRange(f.lvwSearch.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(1).Text & " " & i.SubItems(2).Text.EndsWith(" KB")))
                                    End Sub, sDir)
                End Sub)
-        Assert.Equal({"a.docx True", "b.docx True", "c.docx True"}, oFiles)
+        Assert.Equal({"a.docx True", "b.docx True", "c.docx True", "d.docx True", "e.docx True"}, oFiles)
     End Sub
 
     <Fact>
