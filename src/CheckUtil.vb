@@ -822,6 +822,8 @@ Public Class CheckUtil
                     swHalf = Replace(swHalf, ")", "\)")
 
                     swkThis = "[" & swHalf & swWide & "]"
+                    ' A voiced kana's narrow form is two characters (ガ → ｶﾞ), so it is an alternative, not a class.
+                    If StrConv(achr.ToString, VbStrConv.Narrow, 0).Length > 1 Then swkThis = "(?:" & swHalf & "|" & swWide & ")"
 
                     ' A half-width "|" is kept bare so it still separates alternatives: "ab|c"
                     ' becomes "[aａ][bｂ]|[cｃ]". A full-width "｜" becomes "[|｜]" and matches

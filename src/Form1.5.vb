@@ -412,7 +412,7 @@ Partial Public Class Form1
 		tBgw.bCancel = False
 
 		'//対象をカウントする
-		ReDim tBgw.tReplace(Me.lvwReplace.SelectedItems.Count() - 1)
+		ReDim tBgw.tReplace(cnt - 1)
 
 		'//置換対象
 		Me.lvwReplace.BeginUpdate()

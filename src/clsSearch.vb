@@ -114,7 +114,7 @@ Friend Class clsSearch
         ' in this file.
         typWord.Name = GetFileName(sPath, True)
 
-        If wdDocs Is Nothing Then
+        If wdDoc Is Nothing Then
             MsgBox("Wordファイルを開けません。" & vbCrLf & sPath, MsgBoxStyle.Critical)
             Return False
         End If

@@ -9,7 +9,7 @@ Public Class frmDialog
     Friend WithEvents btnCancel As New Button
 
     Public Sub New()
-        Me.ControlBox = False
+        Me.CloseBox = False
         Me.ClientSize = New Size(240, 80)
         With lblMessage
             .Text = "処理中です。しばらくお待ちください。"

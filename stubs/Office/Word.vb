@@ -64,7 +64,7 @@ Namespace Word
                 If oDoc.FullName = sPath Then Return oDoc
             Next
             Dim oNew As New Document(_App, sPath, File.ReadAllBytes(sPath), TypeOf [ReadOnly] Is Boolean AndAlso CBool([ReadOnly]))
-            Items.Add(oNew)
+            Items.Insert(0, oNew)
             Return oNew
         End Function
 
@@ -74,10 +74,11 @@ Namespace Word
                 oPackage.AddMainDocumentPart().Document = New W.Document(New W.Body(New W.Paragraph()))
             End Using
             Dim oNew As New Document(_App, "", oStream.ToArray(), False)
-            Items.Add(oNew)
+            Items.Insert(0, oNew)
             Return oNew
         End Function
 
+        ''' <summary> As in Word's collection, the document opened or added last is item 1. </summary>
         Public Function Item(Index As Integer) As Document
             If Index < 1 OrElse Index > Items.Count Then Throw New COMException("The requested member of the collection does not exist.")
             Return Items(Index - 1)

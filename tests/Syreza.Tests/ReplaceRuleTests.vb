@@ -49,6 +49,24 @@ Public Class ReplaceRuleTests
                       "1 件置換しますがよろしいですか？", "置換が完了しました。", "置換対象がありません。"}, Ui.Messages)
     End Sub
 
+    ''' <summary> A selection holding a row already replaced replaces and saves only the other rows. </summary>
+    <Fact>
+    Public Sub ReplaceSkipsRowsAlreadyReplaced()
+        Dim sDir = Docs.Folder()
+        Docs.Make(sDir, "a.docx", Docs.P("ACME"))
+        Dim sSecond = Docs.Make(sDir, "b.docx", Docs.P("ACME Ltd"))
+        Ui.Run(Sub() Ui.StartProgram(Sub(f)
+                                         Ui.Search(f, "ACME")
+                                         f.lvwReplace.Items(0).Selected = True
+                                         f.cboReplace.Text = "Corp"
+                                         Ui.Reply(DialogResult.Yes)
+                                         f.btnReplace.PerformClick()
+                                         Ui.ReplaceAll(f, "Corp")
+                                     End Sub, sDir))
+        Assert.Equal({"1 件置換しますがよろしいですか？", "置換が完了しました。", "1 件置換しますがよろしいですか？", "置換が完了しました。"}, Ui.Messages)
+        Assert.Equal({"Corp Ltd"}, Docs.Texts(sSecond))
+    End Sub
+
     ''' <summary>
     ''' With the backup option a dated copy is kept; a read-only document is refused, or with its option
     ''' written to name_Replace.docx, and stays as it was.

@@ -8,6 +8,8 @@ Public Class RuleTests
         Assert.True(oRegExp.IsMatch("An APPLE"))
         Make_Regex("ａｐｐｌｅ", True, False, False, False)
         Assert.False(oRegExp.IsMatch("An APPLE"))
+        Make_Regex("ガイド", False, False, False, False)
+        Assert.Equal("ｶﾞｲﾄﾞ", oRegExp.Match("Signed: ｶﾞｲﾄﾞ ｺｰﾎﾟ").Value)
         Make_Regex("apple", True, True, False, False)
         Assert.False(oRegExp.IsMatch("An APPLE"))
         Make_Regex("pie|a.b", True, False, False, False)
@@ -22,6 +24,16 @@ Public Class RuleTests
         Make_Regex("(x", False, False, False, False)
         Assert.True(oRegExp.IsMatch("(x"))
         Assert.Throws(Of ArgumentException)(Sub() Make_Regex("(x", False, False, False, True))
+    End Sub
+
+    ''' <summary> A document that Word can't open shows the program's message and ends the search. </summary>
+    <Fact>
+    Public Sub SearchEndsAtADocumentWordCannotOpen()
+        Dim sDir = Docs.Folder()
+        Dim sOld = Path.Combine(sDir, "old.doc")
+        File.WriteAllText(sOld, "apple")
+        Ui.Run(Sub() Ui.StartProgram(Sub(f) Ui.Search(f, "apple"), sDir))
+        Assert.Equal({"Wordファイルを開けません。" & vbCrLf & sOld}, Ui.Messages)
     End Sub
 
 End Class

@@ -95,21 +95,25 @@ Public Class WordJobTests
         Assert.Equal({"banana pear"}, Docs.Texts(Path.Combine(sDir, "sub", "b.docx")))
     End Sub
 
+    ''' <summary> A table hit is selected as its cell; with a hit of a second document, each is selected in its own document. </summary>
     <Fact>
     Public Sub OpenSelectsTheHitInWord()
         Dim oOut As New StringWriter
         Ui.Run(Sub() Ui.StartProgram(Sub(f)
-                                         Ui.Search(f, "りんご")
+                                         Ui.Search(f, "りんご|banana")
                                          f.lvwReplace.Items(0).Selected = True
                                          Dim oConsole = Console.Out
                                          Console.SetOut(oOut)
                                          Try
+                                             f.mnuOpenReadOnly.PerformClick()
+                                             f.lvwReplace.Items(1).Selected = True
                                              f.mnuOpenReadOnly.PerformClick()
                                          Finally
                                              Console.SetOut(oConsole)
                                          End Try
                                      End Sub, Sample()))
         Assert.Contains("[Word] Selection: りんご apple" & vbCr & ChrW(7), oOut.ToString())
+        Assert.Contains("[Word] Selection: banana apple" & vbCr, oOut.ToString())
     End Sub
 
     <Fact>
