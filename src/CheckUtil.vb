@@ -165,12 +165,12 @@ Public Class CheckUtil
     '''--------------------------------------------------------------------------------------------------------------------------------
     Public Shared Function IsNumberEx(ByVal Expression As Object, ByVal iDefault As Integer) As Integer
         ' Leading zeros are dropped, so "007" gives 7. A digit string beyond Integer.MaxValue,
-        ' such as "3000000000", passes IsNumber, and CInt then throws OverflowException instead of
-        ' returning iDefault.
+        ' such as "3000000000", passes IsNumber but not TryParse, and returns iDefault.
         Try
+            Dim iValue As Integer
             'チェック
-            If (CheckUtil.IsNumber(Expression)) Then
-                Return CInt(Expression.ToString())
+            If (CheckUtil.IsNumber(Expression)) AndAlso Integer.TryParse(Expression.ToString(), iValue) Then
+                Return iValue
             Else
                 Return iDefault
             End If
@@ -820,6 +820,8 @@ Public Class CheckUtil
                     swHalf = Replace(swHalf, "]", "\]")
                     swHalf = Replace(swHalf, "(", "\(")
                     swHalf = Replace(swHalf, ")", "\)")
+                    ' A caret first in a class would negate it: "^" becomes "[\^＾]", not "[^＾]".
+                    swHalf = Replace(swHalf, "^", "\^")
 
                     swkThis = "[" & swHalf & swWide & "]"
                     ' A voiced kana's narrow form is two characters (ガ → ｶﾞ), so it is an alternative, not a class.

@@ -332,9 +332,9 @@ Public Class FileUtil
                     ' An undefined variable gives no entry, so the ToString call throws and the
                     ' caller gets the exception.
                     Dim sInEnv As String = myDic(sEnv).ToString()
-                    ' Only the first %NAME% pair is expanded, and text before the first % is not
-                    ' kept. With TEMP set to C:\Tmp, "%TEMP%\a.txt" gives "C:\Tmp\a.txt".
-                    EnvPathToFullPath = sInEnv & sPath.Substring(iP2 + 1)
+                    ' Only the first %NAME% pair is expanded; text before and after it is kept.
+                    ' With TEMP set to C:\Tmp, "%TEMP%\a.txt" gives "C:\Tmp\a.txt".
+                    EnvPathToFullPath = sPath.Substring(0, iP1) & sInEnv & sPath.Substring(iP2 + 1)
                 End If
             End If
         Catch ex As Exception

@@ -314,7 +314,7 @@ Partial Public Class Form1
                 sWordDir = .SelectedPath
 
                 'ListBox設定
-                Set_lvwSearch_Item(Split(.SelectedPath, ","))
+                Set_lvwSearch_Item(New String() {.SelectedPath})
             End With
 
         Catch ex As Exception

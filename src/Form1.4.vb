@@ -221,6 +221,7 @@ Partial Public Class Form1
                 End If
                 If Not sPreDoc = sDoc Then
                     If Not OfficeUtil.DOC_Open_File(sDoc, 0, bReadOnly, False, Setting.txtPassword) Then Exit For
+                    sPreDoc = sDoc
                 End If
                 If lvwSelect.Name = lvwReplace.Name Then            '文字置換の場合取消線を設定
                     ' Selection and colouring are always applied to the first document in Word's
@@ -285,7 +286,7 @@ Partial Public Class Form1
             OfficeUtil.MRComObject(objShapes)
             OfficeUtil.MRComObject(objRange)
         End Try
-        If bReadOnly Then If (Not OfficeUtil.xlBook Is Nothing) Then OfficeUtil.xlBook.Saved = True
+        If bReadOnly Then If (Not OfficeUtil.wdDoc Is Nothing) Then OfficeUtil.wdDoc.Saved = True
         OfficeUtil.DOC_Visible_File(True)
         OfficeUtil.DOC_Dispose_App()
     End Sub

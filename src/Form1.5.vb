@@ -15,7 +15,8 @@ Partial Public Class Form1
 		Dim xlCell1 As Object = Nothing
 		Dim xlCell2 As Object = Nothing
 		Dim bState As Boolean = True
-		Dim vValues As Array = Nothing
+		' Object, not Array: a single cell's Value is a scalar and is refused below, not cast.
+		Dim vValues As Object = Nothing
 
 		Try
 			'// 開く
@@ -90,10 +91,11 @@ Partial Public Class Form1
 			OfficeUtil.MRComObject(xlCell1)
 			OfficeUtil.MRComObject(xlRngVal)
 
-		End Try
+			' This runs after every path, including the early Exit Try and an exception, so Excel
+			' is always closed.
+			OfficeUtil.XLS_Close_App()
 
-		' This runs after every path, including the early Exit Try, so Excel is always closed.
-		OfficeUtil.XLS_Close_App()
+		End Try
 
 	End Sub
 
@@ -136,7 +138,7 @@ Partial Public Class Form1
 			Buf.Append(lv1.SubItems(4).Text & vbTab)
 			Buf.AppendLine()
 		Next
-		Clipboard.SetText(Buf.ToString)
+		If Buf.Length <> 0 Then Clipboard.SetText(Buf.ToString)
 	End Sub
 
 	Private Sub Context_CopyFull()
@@ -147,7 +149,7 @@ Partial Public Class Form1
 			'// ディレクトリ＋ファイル名
 			Buf.AppendLine(FileUtil.CombinePath(lv1.SubItems(1).Text, lv1.SubItems(2).Text))
 		Next
-		Clipboard.SetText(Buf.ToString)
+		If Buf.Length <> 0 Then Clipboard.SetText(Buf.ToString)
 	End Sub
 
 	Private Sub Context_CopyValue()
@@ -156,7 +158,7 @@ Partial Public Class Form1
 		For Each lv1 In Me.lvwReplace.SelectedItems
 			Buf.AppendLine(lv1.SubItems(4).Text)
 		Next
-		Clipboard.SetText(Buf.ToString)
+		If Buf.Length <> 0 Then Clipboard.SetText(Buf.ToString)
 	End Sub
 
 	Private Sub Context_Del()
@@ -306,6 +308,8 @@ Partial Public Class Form1
 				.Items.Insert(0, .Text)
 			End If
 		End With
+
+		Return sRet
 
 	End Function
 
@@ -613,14 +617,15 @@ Partial Public Class Form1
 			aSearch = Split(tBgw.cmbSearch, "|")
 			aReplace = Split(tBgw.cmbReplace, "|")
 
-			' Each replacement character is followed by a tab marker, so later search pairs cannot
-			' match text that an earlier pair produced. Example: search "a|b", replace "b|c" turns
-			' "ab" into "b\tb", then "b\tc\t", and finally "bc" rather than "cc".
+			' Each replacement character is followed by a marker (vbNullChar, which document text
+			' never holds, unlike a tab), so later search pairs cannot match text that an earlier
+			' pair produced. Example: search "a|b", replace "b|c" turns "ab" into "b\0b", then
+			' "b\0c\0", and finally "bc" rather than "cc".
 			For cnt = 0 To UBound(aSearch)
 				S1 = New System.Text.StringBuilder
 
 				For Each sChar In aReplace(cnt).ToCharArray
-					S1.Append(sChar & vbTab)
+					S1.Append(sChar & vbNullChar)
 				Next
 				aReplace(cnt) = S1.ToString
 				Try
@@ -644,25 +649,26 @@ Partial Public Class Form1
 						sNext = sTarget1.Substring(Mtc.Index + Mtc.Length, 1)
 					End If
 
-					' A match followed by a tab is text inserted by an earlier pair, so it is left
-					' as is.
-					If sNext <> vbTab Then
+					' A match followed by the marker is text inserted by an earlier pair, so it is
+					' left as is.
+					If sNext <> vbNullChar Then
 						' The count of 1 and the start at Mtc.Index mean only this match is
 						' replaced; the rest of the string is scanned again in the next pass.
 						sTarget1 = oRegExp.Replace(sTarget1, aReplace(cnt), 1, Mtc.Index)
 					End If
 
-					' The next scan starts after the inserted replacement, so the replacement's
-					' own characters are not matched again.
-					i = Mtc.Index + aReplace(cnt).Length
+					' The next scan starts after the inserted replacement, or after a match left as
+					' is, so neither is matched again; an empty match moves on one more character.
+					i = Mtc.Index + If(sNext <> vbNullChar, aReplace(cnt).Length, Mtc.Length) + If(Mtc.Length = 0, 1, 0)
+					If i > sTarget1.Length Then Exit Do
 
 				Loop
 
 			Next
 
-			' This removes the tab markers once all pairs are done; the result is the plain
+			' This removes the markers once all pairs are done; the result is the plain
 			' replaced text.
-			sTarget1 = Replace(sTarget1, vbTab, "")
+			sTarget1 = Replace(sTarget1, vbNullChar, "")
 
 		End If
 

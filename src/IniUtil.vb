@@ -7,7 +7,7 @@ Imports System.Text
 ''' a section (sApp), usually a key, and the INI file path.
 ''' </summary>
 Public Class IniUtil
-    <DllImport("KERNEL32.DLL")> _
+    <DllImport("KERNEL32.DLL", CharSet:=CharSet.Unicode)> _
     Public Shared Function WritePrivateProfileString( _
             ByVal lpAppName As String, _
             ByVal lpKeyName As String, _
@@ -353,6 +353,7 @@ Public Class IniUtil
         Dim pAClass As Reflection.PropertyInfo
         Dim sType As String
         Dim iInt As Integer
+        Dim lLng As Long
         Dim bBol As Boolean
         Dim sStr As String
         Dim cCol As Color
@@ -366,14 +367,18 @@ Public Class IniUtil
             Reflection.BindingFlags.Static Or
             Reflection.BindingFlags.Public Or
             Reflection.BindingFlags.NonPublic)
-            ' Special-name properties are skipped.
-            If (pAClass.IsSpecialName = False) Then
+            ' Special-name and read-only properties are skipped.
+            If (pAClass.IsSpecialName = False) AndAlso pAClass.CanWrite Then
                 sType = pAClass.PropertyType.Name
                 ' Types are matched by short name only, so any type named Color would also match.
-                If (sType = "Int32" OrElse sType = "Int64") Then
+                If (sType = "Int32") Then
                     iInt = GetInteger("Setting", pAClass.Name, _
                                       CInt(pAClass.GetValue(oClass, Nothing)), sPath)
                     pAClass.SetValue(oClass, iInt, Nothing)
+                ElseIf (sType = "Int64") Then
+                    ' Read as text, so values beyond the Int32 range come back; text that is no
+                    ' number keeps the current value.
+                    If Long.TryParse(GetString("Setting", pAClass.Name, "", sPath), lLng) Then pAClass.SetValue(oClass, lLng, Nothing)
                 ElseIf (sType = "Boolean") Then
                     bBol = GetBoolean("Setting", pAClass.Name, _
                                       CBool(pAClass.GetValue(oClass, Nothing)), sPath)
@@ -411,7 +416,7 @@ Public Class IniUtil
             If (pAClass.IsSpecialName = False) Then
                 sType = pAClass.PropertyType.Name
                 If (sType = "Int32" OrElse sType = "Int64") Then
-                    SetInteger("Setting", pAClass.Name, CInt(pAClass.GetValue(oClass, Nothing)), sPath)
+                    SetString("Setting", pAClass.Name, CStr(pAClass.GetValue(oClass, Nothing)), sPath)
                 ElseIf (sType = "Boolean") Then
                     SetBoolean("Setting", pAClass.Name, CBool(pAClass.GetValue(oClass, Nothing)), sPath)
                 ElseIf (sType = "String") Then

@@ -98,7 +98,7 @@ Public Class ListViewItemComparer
             Case ComparerMode.Integer
                 ' The text must parse as an Integer, or Parse throws. Numeric order puts "9"
                 ' before "10", where text order would not.
-                returnValue = Integer.Parse(listviewX.SubItems(Me._column).Text) - Integer.Parse(listviewY.SubItems(Me._column).Text)
+                returnValue = Integer.Parse(listviewX.SubItems(Me._column).Text).CompareTo(Integer.Parse(listviewY.SubItems(Me._column).Text))
             Case ComparerMode.DateTime
                 ' The text is parsed with the current culture's date format.
                 returnValue = DateTime.Compare(DateTime.Parse(listviewX.SubItems(Me._column).Text), DateTime.Parse(listviewY.SubItems(Me._column).Text))

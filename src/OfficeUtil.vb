@@ -100,6 +100,7 @@ Public Class OfficeUtil
                                 ' Gives the new group its recorded name so the outer Range call
                                 ' can find it.
                                 oShape.Name = oNode.Name
+                                sReturn = oNode.Name
                                 aRegroupObj.Add(oNode.Name)
                                 Exit For
                             End If
@@ -345,8 +346,9 @@ Partial Public Class OfficeUtil
                 Exit Sub
             End If
 
-            ' The Finally block releases the book and collection even if Close throws.
-            xlBook.Close(SaveChanges, FileName, RouteWorkbook)
+            ' The Finally block releases the book and collection even if Close throws. As in
+            ' DOC_Close_Book, a missing book (a failed open) is tolerated.
+            If xlBook IsNot Nothing Then xlBook.Close(SaveChanges, FileName, RouteWorkbook)
 
         Finally
 
@@ -584,8 +586,8 @@ Partial Public Class OfficeUtil
             End If
 
             If wdDoc IsNot Nothing Then
-                ' Unlike XLS_Close_Book, a missing document is tolerated, and FileName and
-                ' RouteDocument are not passed on.
+                ' As in XLS_Close_Book, a missing document is tolerated. Unlike it, FileName
+                ' and RouteDocument are not passed on.
                 wdDoc.Close(SaveChanges)
             End If
 

@@ -210,6 +210,9 @@ Friend Class clsReplace
             If bErrWarnShape Then tBgw.sResultMsg = tBgw.sResultMsg & "・シェイプの置換に失敗しました。"
             If bErrWarnWord Then tBgw.sResultMsg = tBgw.sResultMsg & "・ ファイルが既に開かれている。" & vbNewLine & "・ ファイルが読取専用に設定されている。"
 
+            ' The batch ran to its end; only a cancel returns False.
+            Replace_Word_File = True
+
         Finally
             ' Word is closed even after an exception or a cancel.
             DOC_Close_App()

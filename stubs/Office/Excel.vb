@@ -82,7 +82,6 @@ Namespace Excel
 
     Public Class Workbook
         Public ReadOnly Property Worksheets As New Worksheets
-        Public Property Saved As Boolean = True
     End Class
 
     Public Class Worksheets

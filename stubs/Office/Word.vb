@@ -100,6 +100,7 @@ Namespace Word
         Friend ReadOnly ShapeList As New List(Of Shape)
 
         Public Property FullName As String
+        Public Property Saved As Boolean = True
 
         Friend Sub New(oApp As Application, sPath As String, bytes As Byte(), bReadOnly As Boolean)
             _App = oApp

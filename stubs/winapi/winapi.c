@@ -5,8 +5,8 @@
  * user32: GetSystemMenu, EnableMenuItem and DrawMenuBar are plain stand-ins; there is no
  * system menu to change.
  * kernel32: the INI profile functions work for real on the file named by the caller:
- * WritePrivateProfileStringA takes UTF-8 (Mono's ANSI), GetPrivateProfileStringW and
- * GetPrivateProfileIntW take and give UTF-16, as the program's declarations ask for.
+ * WritePrivateProfileStringW, GetPrivateProfileStringW and GetPrivateProfileIntW take and give
+ * UTF-16, as the program's declarations ask for; the file holds UTF-8.
  */
 #include <ctype.h>
 #include <stdint.h>
@@ -132,8 +132,8 @@ static char *ini_get(const char *path, const char *app, const char *key)
     return value;
 }
 
-/* A NULL key deletes the section, a NULL value deletes the key, else the key is set. */
-int WritePrivateProfileStringA(const char *app, const char *key, const char *value, const char *path)
+/* A NULL key deletes the section, a NULL value deletes the key, else the key is set (UTF-8). */
+static int ini_set(const char *app, const char *key, const char *value, const char *path)
 {
     ini_t ini;
     int sec, k, ok;
@@ -216,6 +216,14 @@ static int from_utf8(const char *s, wchar16 *buf, int size)
     }
     buf[n] = 0;
     return n;
+}
+
+int WritePrivateProfileStringW(const wchar16 *app, const wchar16 *key, const wchar16 *value, const wchar16 *path)
+{
+    char *a = to_utf8(app), *k = to_utf8(key), *v = to_utf8(value), *f = to_utf8(path);
+    int ok = ini_set(a, k, v, f);
+    free(a); free(k); free(v); free(f);
+    return ok;
 }
 
 /* The value of the key, or the default (NULL counts as ""), cut to fit the buffer. */

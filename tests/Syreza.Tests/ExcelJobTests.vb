@@ -40,18 +40,25 @@ Public Class ExcelJobTests
     Public Sub TemplateOfAnotherShapeOrUnreadableIsRefused()
         Dim sDir = Docs.Folder()
         Dim sThree = Docs.Workbook(sDir, "three.xlsx", {"a", "x", "1"})
+        Dim sOne = Docs.Workbook(sDir, "one.xlsx", {"a"})
         Dim sBroken = Path.Combine(sDir, "broken.xls")
         File.WriteAllText(sBroken, "no workbook")
         Dim sBoxes As String = Nothing
         Ui.Run(Sub() Ui.StartProgram(Sub(f)
                                          Ui.Choose(sThree)
                                          f.mnuLoadTemplate.PerformClick()
+                                         Ui.Choose(sOne)
+                                         f.mnuLoadTemplate.PerformClick()
                                          Ui.Choose(sBroken)
                                          f.mnuLoadTemplate.PerformClick()
                                          sBoxes = f.cboSearch.Text & "/" & f.cboReplace.Text
                                      End Sub))
-        Assert.Equal({"ファイルが読み込めませんでした。" & vbCrLf & sThree, "ファイルが読み込めませんでした。" & vbCrLf & sBroken}, Ui.Messages)
+        Assert.Equal({sThree, sOne, sBroken}.Select(Function(s) "ファイルが読み込めませんでした。" & vbCrLf & s), Ui.Messages)
         Assert.Equal("/", sBoxes)
+        ' Closing the book after a failed open is quiet.
+        Assert.False(OfficeUtil.XLS_Open_File(sBroken))
+        OfficeUtil.XLS_Close_Book()
+        OfficeUtil.XLS_Close_App()
     End Sub
 
     ''' <summary> Addresses up to two letters, and the last cell of a used range that does not start at A1. </summary>

@@ -1,20 +1,26 @@
 ''' <summary> The rules that replacing rests on: the preview, the refusals, and how documents are opened and saved. </summary>
 Public Class ReplaceRuleTests
 
-    ''' <summary> "|" pairs replace by position and leave text that an earlier pair wrote alone; regex mode uses the groups. </summary>
+    ''' <summary>
+    ''' "|" pairs replace by position and leave text that an earlier pair wrote alone, keep the document's
+    ''' tabs, and end with an empty search or replacement; regex mode uses the groups.
+    ''' </summary>
     <Fact>
     Public Sub PreviewReplacesPairsOnceAndUsesRegexGroups()
         Dim oPreview As New List(Of String)
         Ui.Run(Sub() Ui.StartProgram(Sub(f)
                                          Ui.Search(f, "a|b")
                                          Ui.ReplaceAll(f, "b|c", DialogResult.No)
-                                         oPreview.Add(f.lvwReplace.Items(0).SubItems(5).Text)
+                                         oPreview.AddRange(From i As ListViewItem In f.lvwReplace.Items Select i.SubItems(5).Text)
+                                         Ui.Search(f, "a|")
+                                         Ui.ReplaceAll(f, "|", DialogResult.No)
+                                         oPreview.AddRange(From i As ListViewItem In f.lvwReplace.Items Select i.SubItems(5).Text)
                                          f.chkRegEx.Checked = True
                                          Ui.Search(f, "(\d+)円")
                                          Ui.ReplaceAll(f, "$1 yen", DialogResult.No)
                                          oPreview.Add(f.lvwReplace.Items(0).SubItems(5).Text)
-                                     End Sub, Docs.Make(Docs.Folder(), "a.docx", Docs.P("ab 120円"))))
-        Assert.Equal({"bc 120円", "ab 120 yen"}, oPreview)
+                                     End Sub, Docs.Make(Docs.Folder(), "a.docx", Docs.P("ab 120円"), Docs.P("a" & vbTab & "b"))))
+        Assert.Equal({"bc 120円", "b" & vbTab & "c", "b 120円", vbTab & "b", "ab 120 yen"}, oPreview)
     End Sub
 
     <Fact>

@@ -10,6 +10,8 @@ Public Class RuleTests
         Assert.False(oRegExp.IsMatch("An APPLE"))
         Make_Regex("ガイド", False, False, False, False)
         Assert.Equal("ｶﾞｲﾄﾞ", oRegExp.Match("Signed: ｶﾞｲﾄﾞ ｺｰﾎﾟ").Value)
+        Make_Regex("1^2", False, False, False, False)
+        Assert.Equal("1＾2", oRegExp.Match("1x2 1＾2").Value)
         Make_Regex("apple", True, True, False, False)
         Assert.False(oRegExp.IsMatch("An APPLE"))
         Make_Regex("pie|a.b", True, False, False, False)

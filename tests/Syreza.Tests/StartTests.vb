@@ -6,6 +6,7 @@ Public Class StartTests
         Dim sLimit As String = Nothing
         Dim sTitle As String = Nothing
         Dim bOption As Boolean
+        Dim iWidth As Integer
         Dim oHistory As New List(Of String)
         Ui.Run(Sub()
                    Ui.When(Of FormVersion)(Sub(f)
@@ -17,9 +18,11 @@ Public Class StartTests
                                        f.btnSearchOption.PerformClick()
                                        f.cboSearch.Items.Add("りんご")
                                    End Sub)
+                   IniUtil.SetString("lvwSearch", "ColWidth", "3000000000|194|60|116", Ui.Ini)
                    Ui.Restart(Sub(f)
                                        bOption = f.grpSerchOption.Enabled
                                        oHistory.AddRange(f.cboSearch.Items.Cast(Of String)())
+                                       iWidth = f.lvwSearch.Columns(0).Width
                                    End Sub)
                End Sub)
         Assert.Equal(Today.AddMonths(AppUtil.C_AddMonth).ToShortDateString(), sLimit)
@@ -27,6 +30,22 @@ Public Class StartTests
         Assert.DoesNotContain("FormVersion", Ui.Dialogs)
         Assert.True(bOption)
         Assert.Equal({"りんご"}, oHistory)
+        Assert.Equal(100, iWidth)
     End Sub
+
+    ''' <summary> Option settings keep a Long beyond the Integer range and pass over a read-only property. </summary>
+    <Fact>
+    Public Sub OptionSettingsKeepLongValuesAndSkipReadOnlyOnes()
+        Dim sIni = Path.Combine(Docs.Folder(), "o.ini")
+        IniUtil.Set_OptionSetting(New Options With {.Big = 3000000000L}, sIni)
+        Dim oLoaded As Object = New Options
+        IniUtil.Get_OptionSetting(oLoaded, sIni)
+        Assert.Equal(3000000000L, CType(oLoaded, Options).Big)
+    End Sub
+
+    Private Class Options
+        Public Property Big As Long
+        Public ReadOnly Property Fixed As String = "fixed"
+    End Class
 
 End Class
