@@ -33,9 +33,8 @@ Public Class BaseListView
 
     Private Sub ListViewEx_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Try
-            ' Only Ctrl+A counts here (key code 65 is Keys.A). Holding Alt or Shift as well
-            ' cancels it.
-            If e.Alt = False AndAlso e.Control = True AndAlso e.Shift = False AndAlso e.KeyCode = 65 Then
+            ' Only Ctrl+A counts here. Holding Alt or Shift as well cancels it.
+            If e.Alt = False AndAlso e.Control = True AndAlso e.Shift = False AndAlso e.KeyCode = Keys.A Then
                 Me.BeginUpdate()
                 SelectAllItem()
                 Me.EndUpdate()

@@ -158,7 +158,7 @@ Partial Public Class Form1
             'すでに追加されているファイルを取得する
             Dim colDocs As New List(Of String)
             For Each lvwItem As ListViewItem In .Items
-                colDocs.Add(FileUtil.CombinePath(lvwItem.Text, lvwItem.SubItems(1).Text))
+                colDocs.Add(FileUtil.CombinePath(lvwItem.Text, lvwItem.SubItems(C_S_COL_NAME).Text))
             Next
 
             Dim lvwItemAdd As ListViewItem
@@ -208,16 +208,15 @@ Partial Public Class Form1
             Dim sSplitParaNo() As String
             For Each lvwItem In lvwSelect.SelectedItems
                 ' Search-list rows only name a document, so there is no passage to select.
-                ' Replace-list rows hold the folder and file in subitems 1 and 2, the passage text
-                ' in 3 and its location in 6.
+                ' Replace-list rows hold the folder, the file, the place shown and its position.
                 If lvwSelect.Name = lvwSearch.Name Then             '文章読み取り検索時
-                    sDoc = FileUtil.CombinePath(lvwItem.Text, lvwItem.SubItems(1).Text)
+                    sDoc = FileUtil.CombinePath(lvwItem.Text, lvwItem.SubItems(C_S_COL_NAME).Text)
                     sPara = ""
                     iParaNo = "0"
                 Else                                                '文字置換時
-                    sDoc = FileUtil.CombinePath(lvwItem.SubItems(1).Text, lvwItem.SubItems(2).Text)
-                    sPara = lvwItem.SubItems(3).Text
-                    iParaNo = lvwItem.SubItems(6).Text
+                    sDoc = FileUtil.CombinePath(lvwItem.SubItems(C_R_COL_PATH).Text, lvwItem.SubItems(C_R_COL_NAME).Text)
+                    sPara = lvwItem.SubItems(C_R_COL_TARGET).Text
+                    iParaNo = lvwItem.SubItems(C_R_COL_POSITION).Text
                 End If
                 If Not sPreDoc = sDoc Then
                     If Not OfficeUtil.DOC_Open_File(sDoc, 0, bReadOnly, False, Setting.txtPassword) Then Exit For
@@ -227,7 +226,7 @@ Partial Public Class Form1
                     ' Selection and colouring are always applied to the first document in Word's
                     ' collection.
                     objWord = OfficeUtil.wdDocs.Item(1)
-                    ' Table passages contain "[Table " and keep their location in subitem 6 as
+                    ' Table passages contain "[Table " and keep their location in the position column as
                     ' comma-separated table, row and column numbers, so "2,3,1" selects table 2,
                     ' row 3, column 1. This test must come before the plain "[" test below,
                     ' because table text also contains "[".
@@ -237,7 +236,7 @@ Partial Public Class Form1
                         objRowCell.Select()
                         ' The item is selected again after the GoTo so that the selection ends on
                         ' the target.
-                        OfficeUtil.wdApp.Selection.GoTo(9)
+                        OfficeUtil.wdApp.Selection.GoTo(OfficeUtil.wdGoToObject)
                         objRowCell.Select()
                         If Setting.chkReadOnlyBC Then objRowCell.Range.Font.Color = RGB(Setting.cReadOnlyBC.R, Setting.cReadOnlyBC.G, Setting.cReadOnlyBC.B)
                     ElseIf sPara.IndexOf("[") >= 0 Then            'シェイプならセルを選択する
@@ -256,7 +255,7 @@ Partial Public Class Form1
                             For Each objShapes In objWord.Shapes
                                 If objShapes.Name = sParentShape Then       '親シェイプが存在すれば親シェイプを優先選択
                                     objShapes.Select()
-                                    OfficeUtil.wdApp.Selection.GoTo(9)
+                                    OfficeUtil.wdApp.Selection.GoTo(OfficeUtil.wdGoToObject)
                                     objShapes.Select()
                                     Exit For
                                 End If
@@ -268,7 +267,7 @@ Partial Public Class Form1
                     Else
                         objRange = objWord.Paragraphs.Item(Integer.Parse(iParaNo)).Range
                         objRange.Select()
-                        OfficeUtil.wdApp.Selection.GoTo(9)
+                        OfficeUtil.wdApp.Selection.GoTo(OfficeUtil.wdGoToObject)
                         objRange.Select()
                         ' Here the colour is set only in read-only mode, unlike the table and
                         ' shape cases.
@@ -300,8 +299,8 @@ Partial Public Class Form1
         Dim iPagePos As Integer = 0
         sbX.AppendLine("文字列「" + Me.txtSearch.Text + "」の検索結果")
         iPagePos += 1
-        For iPos As Integer = 1 To 5
-            ' Only columns 1 to 5 are exported; column 0 and any later columns are left out.
+        For iPos As Integer = C_R_COL_PATH To C_R_COL_REP_VALUE
+            ' Only the columns from the folder to the replaced value are exported; No and Index are left out.
             sbX.Append(Me.lvwReplace.Columns(iPos).Text + Chr(9))
         Next
         sbX.AppendLine()
@@ -309,7 +308,7 @@ Partial Public Class Form1
         With Me.lvwReplace
             Dim lvwItem As ListViewItem
             For Each lvwItem In .Items
-                For iPos As Integer = 1 To 5
+                For iPos As Integer = C_R_COL_PATH To C_R_COL_REP_VALUE
                     ' Cells are separated by tabs and line feeds are stripped, because the text is
                     ' pasted and Excel splits it into rows at line breaks and into columns at
                     ' tabs.

@@ -115,7 +115,7 @@ Partial Public Class Form1
             ' The column widths were restored from the INI above, and a width the user dragged
             ' open would show the Index column. Zero is forced again here so that column stays
             ' hidden and only feeds the sort.
-            Me.lvwReplace.Columns.Item(6).Width = 0
+            Me.lvwReplace.Columns.Item(C_R_COL_POSITION).Width = 0
 
             '======================================================================
             Me.Show()

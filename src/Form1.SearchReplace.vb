@@ -107,7 +107,7 @@ Partial Public Class Form1
 			For Each lv1 In Me.lvwSearch.SelectedItems
 				'//--------------------------------------------------------------
 				'// ディレクトリ＋ファイル名
-				Buf.AppendLine(FileUtil.CombinePath(lv1.Text, lv1.SubItems(1).Text))
+				Buf.AppendLine(FileUtil.CombinePath(lv1.Text, lv1.SubItems(C_S_COL_NAME).Text))
 			Next
 			' Clipboard.SetText throws on an empty string, so nothing is copied when no row is
 			' selected.
@@ -123,19 +123,19 @@ Partial Public Class Form1
 		For Each lv1 In Me.lvwReplace.SelectedItems
 			'//--------------------------------------------------------------
 			'// 行
-			Buf.Append(lv1.SubItems(0).Text & vbTab)
+			Buf.Append(lv1.SubItems(C_R_COL_NO).Text & vbTab)
 			'//--------------------------------------------------------------
 			'// ディレクトリ
-			Buf.Append(lv1.SubItems(1).Text & vbTab)
+			Buf.Append(lv1.SubItems(C_R_COL_PATH).Text & vbTab)
 			'//--------------------------------------------------------------
 			'// ファイル名
-			Buf.Append(lv1.SubItems(2).Text & vbTab)
+			Buf.Append(lv1.SubItems(C_R_COL_NAME).Text & vbTab)
 			'//--------------------------------------------------------------
 			'// 対象
-			Buf.Append(lv1.SubItems(3).Text & vbTab)
+			Buf.Append(lv1.SubItems(C_R_COL_TARGET).Text & vbTab)
 			'//--------------------------------------------------------------
 			'// 値
-			Buf.Append(lv1.SubItems(4).Text & vbTab)
+			Buf.Append(lv1.SubItems(C_R_COL_VALUE).Text & vbTab)
 			Buf.AppendLine()
 		Next
 		If Buf.Length <> 0 Then Clipboard.SetText(Buf.ToString)
@@ -147,7 +147,7 @@ Partial Public Class Form1
 		For Each lv1 In Me.lvwReplace.SelectedItems
 			'//--------------------------------------------------------------
 			'// ディレクトリ＋ファイル名
-			Buf.AppendLine(FileUtil.CombinePath(lv1.SubItems(1).Text, lv1.SubItems(2).Text))
+			Buf.AppendLine(FileUtil.CombinePath(lv1.SubItems(C_R_COL_PATH).Text, lv1.SubItems(C_R_COL_NAME).Text))
 		Next
 		If Buf.Length <> 0 Then Clipboard.SetText(Buf.ToString)
 	End Sub
@@ -156,7 +156,7 @@ Partial Public Class Form1
 		Dim Buf As System.Text.StringBuilder = New System.Text.StringBuilder
 		Dim lv1 As ListViewItem
 		For Each lv1 In Me.lvwReplace.SelectedItems
-			Buf.AppendLine(lv1.SubItems(4).Text)
+			Buf.AppendLine(lv1.SubItems(C_R_COL_VALUE).Text)
 		Next
 		If Buf.Length <> 0 Then Clipboard.SetText(Buf.ToString)
 	End Sub
@@ -208,7 +208,7 @@ Partial Public Class Form1
 		Me.lvwReplace.Items.Clear()
 
 		'//列ソート
-		Me.listViewItemSorter.Column = 0
+		Me.listViewItemSorter.Column = C_R_COL_NO
 		Me.listViewItemSorter.Order = SortOrder.Ascending
 		' The results are sorted by column 0 before the search fills them. Replace_Word sorts on
 		' the same key.
@@ -259,7 +259,7 @@ Partial Public Class Form1
 
 		'//リストからファイルを追加
 		For Each lv In Me.lvwSearch.Items
-			tBgw.aFile.Add(FileUtil.CombinePath(lv.Text, lv.SubItems(1).Text))
+			tBgw.aFile.Add(FileUtil.CombinePath(lv.Text, lv.SubItems(C_S_COL_NAME).Text))
 		Next
 
 		lv = Nothing
@@ -429,7 +429,7 @@ Partial Public Class Form1
 		Dim col As Integer = Me.listViewItemSorter.Column
 		Dim ord As SortOrder = Me.listViewItemSorter.Order
 
-		Me.listViewItemSorter.Column = 0
+		Me.listViewItemSorter.Column = C_R_COL_NO
 		Me.listViewItemSorter.Order = SortOrder.Ascending
 		Me.lvwReplace.Sort()
 
@@ -444,13 +444,13 @@ Partial Public Class Form1
 
 					i = cnt
 
-					.tReplace(i).Path = lv.SubItems(1).Text
-					.tReplace(i).Name = lv.SubItems(2).Text
-					.tReplace(i).Target = lv.SubItems(3).Text
-					.tReplace(i).Value = lv.SubItems(4).Text
-					.tReplace(i).RepValue = lv.SubItems(5).Text
+					.tReplace(i).Path = lv.SubItems(C_R_COL_PATH).Text
+					.tReplace(i).Name = lv.SubItems(C_R_COL_NAME).Text
+					.tReplace(i).Target = lv.SubItems(C_R_COL_TARGET).Text
+					.tReplace(i).Value = lv.SubItems(C_R_COL_VALUE).Text
+					.tReplace(i).RepValue = lv.SubItems(C_R_COL_REP_VALUE).Text
 					.tReplace(i).Row = lv.Index
-					.tReplace(i).Position = lv.SubItems(6).Text
+					.tReplace(i).Position = lv.SubItems(C_R_COL_POSITION).Text
 
 					cnt += 1
 
@@ -573,9 +573,9 @@ Partial Public Class Form1
 
 			If lv1.BackColor.ToArgb() <> C_ROW_REPLACE.ToArgb() Then
 
-				' Column 5 gets a preview of each not-yet-replaced row. It is later passed on as
+				' The replaced-value column gets a preview of each not-yet-replaced row. It is later passed on as
 				' RepValue.
-				lv1.SubItems(5).Text = Replace_Target(lv1.SubItems(4).Text)
+				lv1.SubItems(C_R_COL_REP_VALUE).Text = Replace_Target(lv1.SubItems(C_R_COL_VALUE).Text)
 
 			End If
 

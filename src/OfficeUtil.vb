@@ -51,8 +51,7 @@ Public Class OfficeUtil
                 oShape = oShapes.Item(i)
                 Dim aNode As New ShapeNode
                 aNode.Name = oShape.Name.ToString
-                ' Type 6 is msoGroup.
-                If oShape.Type = 6 Then
+                If oShape.Type = msoGroup Then
                     oShape.Select()
                     oUngroup = oShape.Ungroup
                     ' Members freed by Ungroup are recorded through the recursive call rather than
@@ -144,7 +143,7 @@ Public Class OfficeUtil
         Try
             For Each oGroup As Object In oShapes
                 oShape = oGroup
-                If oShape.Type = 6 Then
+                If oShape.Type = msoGroup Then
                     If CheckGroupShape(oShape, sTarget) Then
                         Return oShape.Name.ToString
                     End If
@@ -171,7 +170,7 @@ Public Class OfficeUtil
                 If oShape.Name = sTaget Then
                     Return True
                 End If
-                If oShape.Type = 6 Then
+                If oShape.Type = msoGroup Then
                     If CheckGroupShape(oShape, sTaget) Then
                         Return True
                     End If

@@ -272,7 +272,7 @@ Friend Class clsReplace
             ' A cell range's text ends with a CR and Chr(7), so two characters are cut. For
             ' example "abc" + CR + Chr(7) (5 chars) becomes "abc". Shorter text throws, and the
             ' caller records that as a failure.
-            sRepstr = sRepstr.Remove(sRepstr.Length - vbCr.Length - Chr(7).ToString().Length)
+            sRepstr = sRepstr.Remove(sRepstr.Length - C_TABLE_CHR.Length)
 
             '置換対象テキストと比較
             If sRepstr = sValue Then
@@ -338,7 +338,7 @@ Friend Class clsReplace
             For Each oShape In oShapes
                 If oShape.Name = sPosition Then
                     Select Case oShape.Type
-                        Case 1, 4, 17
+                        Case msoAutoShape, msoComment, msoTextBox
                             'テキストフレームにテキストがあるかをチェック
                             oTextFrame = oShape.TextFrame
                             oShapeRange = oTextFrame.TextRange
@@ -357,7 +357,7 @@ Friend Class clsReplace
                                 bResult = True
                             End If
 
-                        Case 15
+                        Case msoTextEffect
                             'テキストエフェクトにテキストがあるかをチェック
                             oTextEffect = oShape.TextEffect
                             ' Text effects get the new text but never the replacement colour.

@@ -183,9 +183,9 @@ Friend Class clsSearch
 
                 ' 行末の改行は除外
                 ' テーブルは \r\a
-                If sText.Length >= (vbCr & ChrW(7)).Length AndAlso _
-                          sText.Substring(sText.Length - (vbCr & ChrW(7)).Length) = _
-                          vbCr & ChrW(7) Then
+                If sText.Length >= C_TABLE_CHR.Length AndAlso _
+                          sText.Substring(sText.Length - C_TABLE_CHR.Length) = _
+                          C_TABLE_CHR Then
                     ' 無視する
                     ' 文書は \r
                 ElseIf sText.Length >= vbCr.Length AndAlso _
@@ -282,14 +282,13 @@ Friend Class clsSearch
                 Dim sText As String = ""
 
                 Select Case objShape.Type
-                    ' These are the Office shape types 1 (auto shape), 4 (callout) and 17 (text
-                    ' box). Type 15 is a text effect. Other types leave sText empty, so a pattern
-                    ' that can match an empty string still reports them.
-                    Case 1, 4, 17
+                    ' Other shape types leave sText empty, so a pattern that can match an empty
+                    ' string still reports them.
+                    Case msoAutoShape, msoComment, msoTextBox
                         ' テキストボックス、吹き出し、図形内テキスト
                         sText = objShape.TextFrame.TextRange.Text.ToString()
 
-                    Case 15
+                    Case msoTextEffect
                         ' 図形内テキスト
                         sText = objShape.TextEffect.Text.ToString()
 
@@ -346,7 +345,7 @@ Friend Class clsSearch
 
                         objRange = objCell.Range
                         ' Every end-of-cell mark is removed before matching.
-                        Dim sText As String = objRange.Text.ToString().Replace(vbCr & ChrW(7), "")
+                        Dim sText As String = objRange.Text.ToString().Replace(C_TABLE_CHR, "")
 
                         Dim oMatch As Match = oRegExp.Match(sText)
                         If oMatch.Success Then
