@@ -291,18 +291,17 @@ Public Class BaseForm
 
     Private Sub FrmSetCloseButton(ByVal oForm As Form, ByVal bVisible As Boolean)
         If bVisible Then
-            Dim lngHWnd As Integer
             ' A true bRevert resets the system menu to its default, which enables Close again.
             ' DrawMenuBar then repaints the title bar.
-            lngHWnd = GetSystemMenu(oForm.Handle.ToInt32, -1)
+            GetSystemMenu(oForm.Handle.ToInt32, -1)
             DrawMenuBar(oForm.Handle.ToInt32)
         Else
-            Dim lngHWnd As Integer
+            Dim hMenu As Integer
             ' The menu is reset first so graying always starts from the default menu. Then the
             ' handle of the current menu copy is taken and Close is grayed.
-            lngHWnd = GetSystemMenu(oForm.Handle.ToInt32, -1)
-            lngHWnd = GetSystemMenu(oForm.Handle.ToInt32, False)
-            EnableMenuItem(lngHWnd, SC_CLOSE, MF_GRAYED)
+            GetSystemMenu(oForm.Handle.ToInt32, -1)
+            hMenu = GetSystemMenu(oForm.Handle.ToInt32, False)
+            EnableMenuItem(hMenu, SC_CLOSE, MF_GRAYED)
         End If
     End Sub
 End Class

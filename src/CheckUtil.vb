@@ -778,8 +778,7 @@ Public Class CheckUtil
             ' "*.xls|*.csv" becomes "\*\.xls|\*\.csv" and matches either literal text.
             If bWide Then
                 '正規表現のための特殊記号をエスケープ
-                Dim sEsc As String = ""
-                sEsc = sExp
+                Dim sEsc As String = sExp
                 ' Backslash must be escaped first. Escaping it later would double the backslashes
                 ' added for the other symbols.
                 sEsc = Replace(sEsc, "\", "\\")

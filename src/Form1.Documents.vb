@@ -7,7 +7,6 @@ Partial Public Class Form1
 
     Private Sub btnRegSample_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRegSample.Click
         Try
-            Dim point1 As New Point(Me.Left + tabSyori.Left + tabSearch.Left + grpSearch.Left + btnRegSample.Left + btnRegSample.Width, Me.Top + tabSyori.Top + tabSearch.Top + grpSearch.Top + btnRegSample.Top + btnRegSample.Height)
             cmsRegSample.Show(btnRegSample, btnRegSample.Width, 0)
         Catch ex As System.Exception
             AppUtil.ErrException(ex)

@@ -86,7 +86,7 @@ Partial Public Class Form1
             GetListView_Width(Me.lvwSearch, "172|194|60|116", Path.Ini)
 
             'INIファイル情報：共通設定
-            Get_OptionSetting((Setting), Path.Ini)    '一般情報：ステータスバー表示、...
+            Get_OptionSetting(Setting, Path.Ini)    '一般情報：ステータスバー表示、...
 
             'INIファイル情報：Private
             sWordDir = GetString("PATH", "sWordDir", Path.Exe, Path.Ini)

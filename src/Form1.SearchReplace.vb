@@ -40,8 +40,6 @@ Partial Public Class Form1
 			With xlCell1
 				xlCell2 = .Range(.Cells(1, 1), .Cells(iRow, iCol))
 
-				vValues = xlCell2.Value
-
 				' A range of a single cell returns a scalar rather than an array, so that case is
 				' rejected.
 				If IsArray(xlCell2.Value) Then
@@ -318,7 +316,6 @@ Partial Public Class Form1
 	Private Function Replace_Word() As Boolean
 
 		Dim sRet As Boolean
-		Dim i As Integer
 		Dim cnt As Integer = 0
 		Dim lv As ListViewItem
 
@@ -356,9 +353,7 @@ Partial Public Class Form1
 		tBgw.cmbReplace = Me.cboReplace.Text
 
 		'// 検査する
-		If Check_Replace() = False Then
-
-		End If
+		Check_Replace()
 
 		cnt = 0
 		For Each lv In Me.lvwReplace.SelectedItems
@@ -376,8 +371,7 @@ Partial Public Class Form1
 			Exit Function
 		End If
 
-		Dim str1 As String = cnt & " 件置換しますがよろしいですか？"
-		Dim oMsg As MsgBoxResult = MsgBox(str1, MsgBoxStyle.Question Or MsgBoxStyle.YesNo, AppUtil.Title)
+		Dim oMsg As MsgBoxResult = MsgBox(cnt & " 件置換しますがよろしいですか？", MsgBoxStyle.Question Or MsgBoxStyle.YesNo, AppUtil.Title)
 
 		If oMsg <> MsgBoxResult.Yes Then Exit Function '//キャンセル
 
@@ -442,15 +436,13 @@ Partial Public Class Form1
 
 				With tBgw
 
-					i = cnt
-
-					.tReplace(i).Path = lv.SubItems(C_R_COL_PATH).Text
-					.tReplace(i).Name = lv.SubItems(C_R_COL_NAME).Text
-					.tReplace(i).Target = lv.SubItems(C_R_COL_TARGET).Text
-					.tReplace(i).Value = lv.SubItems(C_R_COL_VALUE).Text
-					.tReplace(i).RepValue = lv.SubItems(C_R_COL_REP_VALUE).Text
-					.tReplace(i).Row = lv.Index
-					.tReplace(i).Position = lv.SubItems(C_R_COL_POSITION).Text
+					.tReplace(cnt).Path = lv.SubItems(C_R_COL_PATH).Text
+					.tReplace(cnt).Name = lv.SubItems(C_R_COL_NAME).Text
+					.tReplace(cnt).Target = lv.SubItems(C_R_COL_TARGET).Text
+					.tReplace(cnt).Value = lv.SubItems(C_R_COL_VALUE).Text
+					.tReplace(cnt).RepValue = lv.SubItems(C_R_COL_REP_VALUE).Text
+					.tReplace(cnt).Row = lv.Index
+					.tReplace(cnt).Position = lv.SubItems(C_R_COL_POSITION).Text
 
 					cnt += 1
 
@@ -511,20 +503,20 @@ Partial Public Class Form1
 	End Function
 
 
-	Private Sub Show_FormOption(Optional ByRef clsSetting As Object = Nothing)
+	Private Sub Show_FormOption(Optional ByRef oSetting As clsSetting = Nothing)
 
 		Dim objDialog As New frmOption
 
 		With objDialog
-			.Setting = clsSetting
+			.Setting = oSetting
 			.Text = "環境設定"
 			.ShowDialog()
 			' Settings are saved and the tray icon mode applied only when the dialog reports
 			' changed values.
 			If .UpdateValues = True Then
-				IniUtil.Set_OptionSetting(clsSetting, AppUtil.Path.Ini)
+				IniUtil.Set_OptionSetting(oSetting, AppUtil.Path.Ini)
 
-				If CType(clsSetting, clsSetting).chkTaskIcon = True Then
+				If oSetting.chkTaskIcon = True Then
 					Me.NotifyIcon = TaskIconType.Minimized
 				Else
 					Me.NotifyIcon = TaskIconType.None
@@ -563,8 +555,6 @@ Partial Public Class Form1
 	End Sub
 
 	Private Function Check_Replace() As Boolean
-
-		Dim Cnt As Integer = 0
 
 		Dim lv1 As ListViewItem
 

@@ -73,16 +73,15 @@ Public Class FormDialog
 
     Private Sub FrmSetCloseButton(ByVal oForm As Form, ByVal bVisible As Boolean)
         If bVisible Then
-            Dim lngHWnd As Integer
-            lngHWnd = GetSystemMenu(oForm.Handle.ToInt32, -1)
+            GetSystemMenu(oForm.Handle.ToInt32, -1)
             DrawMenuBar(oForm.Handle.ToInt32)
         Else
-            Dim lngHWnd As Integer
-            lngHWnd = GetSystemMenu(oForm.Handle.ToInt32, -1)
+            Dim hMenu As Integer
+            GetSystemMenu(oForm.Handle.ToInt32, -1)
             ' The system menu is reset to its default before Close is grayed, so the result is the
             ' same however often this runs.
-            lngHWnd = GetSystemMenu(oForm.Handle.ToInt32, False)
-            EnableMenuItem(lngHWnd, SC_CLOSE, MF_GRAYED)
+            hMenu = GetSystemMenu(oForm.Handle.ToInt32, False)
+            EnableMenuItem(hMenu, SC_CLOSE, MF_GRAYED)
         End If
     End Sub
 

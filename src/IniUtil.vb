@@ -174,7 +174,6 @@ Public Class IniUtil
 
         ' The API truncates values to 254 characters plus the terminator.
         sbSpec.Capacity = 255
-        sResult = sDefault
         ' When the section or key is missing, the API copies sDefault into the buffer, so the
         ' default is returned.
         GetPrivateProfileString(sApp, sKey, sDefault, sbSpec, sbSpec.Capacity, sPath)
@@ -298,7 +297,6 @@ Public Class IniUtil
         Dim hResult As New Hashtable
 
         iSize = GetInteger(sApp, "Count", -1, sPath)
-        GetHashtable = Nothing
         If (iSize > -1) Then
             For iCnt = 0 To iSize Step 1
                 sKey = GetString(sApp, iCnt & ":Key", "", sPath)

@@ -237,10 +237,8 @@ Partial Public Class OfficeUtil
 
 
     Public Shared Function XLS_Create_App() As Boolean
-        Dim bSuccess As Boolean = False
         xlApp = CreateObject("Excel.Application")
-        bSuccess = True
-        Return bSuccess
+        Return True
     End Function
     Public Shared Sub XLS_Close_App()
         If xlApp IsNot Nothing Then
@@ -264,7 +262,6 @@ Partial Public Class OfficeUtil
     ''' Each call starts a new Excel instance.
     ''' </summary>
     Public Shared Function XLS_Open_Add() As Boolean
-        Dim bSuccess As Boolean = False
         XLS_Create_App()
 
         xlBooks = xlApp.Workbooks
@@ -272,9 +269,7 @@ Partial Public Class OfficeUtil
 
         xlBook = xlBooks.Add()
 
-        bSuccess = True
-
-        Return bSuccess
+        Return True
     End Function
 
 
@@ -392,7 +387,6 @@ Partial Public Class OfficeUtil
         Dim oColCell As Object = Nothing
         Dim oRowRange As Object = Nothing
         Dim oColRange As Object = Nothing
-        Dim bSuccess As Boolean = False
         Try
             oCells = oSheet.UsedRange
 
@@ -417,8 +411,7 @@ Partial Public Class OfficeUtil
             MRComObject(oCells)
         End Try
 
-        bSuccess = True
-        Return bSuccess
+        Return True
     End Function
 
     ''' <summary>
@@ -482,10 +475,8 @@ Partial Public Class OfficeUtil
 
 
     Public Shared Function DOC_Create_App() As Boolean
-        Dim bSuccess As Boolean = False
         wdApp = CreateObject("Word.Application")
-        bSuccess = True
-        Return bSuccess
+        Return True
     End Function
     Public Shared Function DOC_Close_App() As Boolean
         If wdApp IsNot Nothing Then
@@ -493,8 +484,7 @@ Partial Public Class OfficeUtil
         End If
 
         DOC_Dispose_App()
-        Dim bSuccess As Boolean = True
-        Return bSuccess
+        Return True
     End Function
     Public Shared Sub DOC_Dispose_App()
 
@@ -507,15 +497,13 @@ Partial Public Class OfficeUtil
     End Sub
 
     Public Shared Function DOC_Open_Add() As Boolean
-        Dim bSuccess As Boolean = False
         DOC_Create_App()
 
         wdDocs = wdApp.Documents
 
         wdDoc = wdDocs.Add
 
-        bSuccess = True
-        Return bSuccess
+        Return True
     End Function
 
 

@@ -381,7 +381,6 @@ Friend Class clsReplace
             MRComObject(oShapeRange)
             MRComObject(oShape)
             MRComObject(oShapes)
-            MRComObject(oShapes)
 
             '単一シェイプ、グループシェイプを復元
             oShapes = wdDoc.Shapes

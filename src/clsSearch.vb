@@ -160,7 +160,6 @@ Friend Class clsSearch
     ' 通常文書
     Private Shared Function Search_Word() As Boolean
 
-        Dim iBTime As Integer = Environment.TickCount()
         Dim aList As New List(Of typeWordFile)
         Dim objParNum As Object = Nothing
         Dim objPar As Object = Nothing
@@ -231,7 +230,6 @@ Friend Class clsSearch
         End Try
 
         ' 方向によってソートされる
-        Dim iETime As Integer = Environment.TickCount()
 
         ' Hits are gathered first and then added in document order when cboUpDown is 0. Any other
         ' value adds them last paragraph first.

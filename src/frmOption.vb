@@ -233,11 +233,6 @@ Public Class frmOption
     '戻値：エラーなし＝True、エラーあり＝False
     '------------------------------------------------------------
     Private Function Check_Error() As Boolean
-        Dim SW_Error As Boolean = False
-
-        'エラーチェック用フラグをクリア
-        SW_Error = False
-
         Check_Error = True
     End Function
 
