@@ -39,7 +39,7 @@ Public Class BaseForm
     ''' True between ResizeBegin and ResizeEnd, so dragging a border does not raise
     ''' ChangeWindowState at every step.
     ''' </summary>
-    Private bWindowResizeing As Boolean = False
+    Private bWindowResizing As Boolean = False
 
     ''' <summary>
     ''' Stays False until Load finishes, and Resize ignores everything before then.
@@ -172,7 +172,7 @@ Public Class BaseForm
     End Sub
     Private Sub FormEx_ResizeBegin(sender As System.Object, e As System.EventArgs) Handles Me.ResizeBegin
         Try
-            bWindowResizeing = True
+            bWindowResizing = True
 
         Catch ex As Exception
             MessageBox.Show(ex.Message & vbNewLine & ex.StackTrace, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -180,7 +180,7 @@ Public Class BaseForm
     End Sub
     Private Sub FormEx_ResizeEnd(sender As System.Object, e As System.EventArgs) Handles Me.ResizeEnd
         Try
-            bWindowResizeing = False
+            bWindowResizing = False
 
         Catch ex As Exception
             MessageBox.Show(ex.Message & vbNewLine & ex.StackTrace, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -189,7 +189,7 @@ Public Class BaseForm
     Private Sub FormEx_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
 
         Try
-            If bWindowResizeing = False AndAlso bFormShown = True Then
+            If bWindowResizing = False AndAlso bFormShown = True Then
 
                 RaiseEvent ChangeWindowState(Me, New System.EventArgs)
 

@@ -12,7 +12,7 @@ Public Class CheckUtil
     ''' Every width and byte-length check depends on this encoding's 1-byte and 2-byte counts.
     ''' Another encoding would change what the comparisons below mean.
     ''' </summary>
-    Private Const C_ENC_SHIS As String = "Shift_JIS"
+    Private Const C_ENC_SJIS As String = "Shift_JIS"
 
 #End Region
 
@@ -36,7 +36,7 @@ Public Class CheckUtil
             Dim bResult As Boolean = False
 
             'チェック
-            Dim enc As Encoding = Encoding.GetEncoding(CheckUtil.C_ENC_SHIS)
+            Dim enc As Encoding = Encoding.GetEncoding(CheckUtil.C_ENC_SJIS)
             ' A Nothing Expression makes GetByteCount throw ArgumentNullException, which the Catch
             ' passes on unchanged.
             Dim iByteLen As Integer = enc.GetByteCount(Expression)
@@ -77,7 +77,7 @@ Public Class CheckUtil
             Dim bResult As Boolean = False
 
             'チェック
-            Dim enc As Encoding = Encoding.GetEncoding(CheckUtil.C_ENC_SHIS)
+            Dim enc As Encoding = Encoding.GetEncoding(CheckUtil.C_ENC_SJIS)
             Dim iByteLen As Integer = enc.GetByteCount(Expression)
             If Expression.Length = iByteLen Then
                 ' Here the byte count equals the character count, so LengthByte 3 allows "abc" but
@@ -393,7 +393,7 @@ Public Class CheckUtil
             Dim bResult As Boolean = False
 
             'チェック
-            Dim enc As Encoding = Encoding.GetEncoding(CheckUtil.C_ENC_SHIS)
+            Dim enc As Encoding = Encoding.GetEncoding(CheckUtil.C_ENC_SJIS)
             If enc.GetByteCount(Expression) <= LengthByte Then
                 bResult = True
             End If
@@ -595,16 +595,16 @@ Public Class CheckUtil
     '''--------------------------------------------------------------------------------------------------------------------------------
     Public Shared Function IsColorEx(ByVal Expression As String, ByVal sDefault As String) As String
         Try
-            Dim bResult As String = sDefault
+            Dim sResult As String = sDefault
 
 
             ' The caller's original text is returned, not the upper-cased form, so "&hff8000"
             ' comes back exactly as typed.
             If CheckUtil.IsColor(Expression) Then
-                bResult = Expression
+                sResult = Expression
             End If
 
-            Return bResult
+            Return sResult
 
         Catch ex As Exception
             Throw
@@ -703,7 +703,7 @@ Public Class CheckUtil
     ''' <returns>True=一致・False=一致しない</returns>
     ''' <remarks>正規表現を取り扱う</remarks>
     '''--------------------------------------------------------------------------------------------------------------------------------
-    Public Shared Function IsMach_Regex(ByVal String1 As String, ByVal String2 As String, _
+    Public Shared Function IsMatch_Regex(ByVal String1 As String, ByVal String2 As String, _
                                         ByVal bWide As Boolean, ByVal bUpLow As Boolean) _
                                         As Boolean
         ' String2 is the pattern and String1 is the text searched. The match is unanchored, so a
@@ -743,7 +743,7 @@ Public Class CheckUtil
 
     '''--------------------------------------------------------------------------------------------------------------------------------
     ''' <summary>
-    ''' IsMach_Regex の検索文字列を正規表現パターンにする
+    ''' IsMatch_Regex の検索文字列を正規表現パターンにする
     ''' </summary>
     ''' <param name="String2">文字列(正規表現)</param>
     ''' <param name="bWide">True=特殊記号をエスケープする、False=1文字ずつ全角・半角どちらにも一致させる</param>

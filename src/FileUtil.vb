@@ -129,7 +129,7 @@ Public Class FileUtil
     ' コマンドラインからファイル/フォルダーのリストを作る
     '===============================================================================
     Public Shared Function GetCommandLine(ByVal sCommandLineArgs As _
-       System.Collections.ObjectModel.ReadOnlyCollection(Of String), ByVal sExtention() As String) As String()
+       System.Collections.ObjectModel.ReadOnlyCollection(Of String), ByVal sExtension() As String) As String()
         Try
             GetCommandLine = Nothing
             If sCommandLineArgs.Count > 0 Then
@@ -139,7 +139,7 @@ Public Class FileUtil
                 For Each sPath As String In sArgs
                     ' Folders are always searched with subfolders, and overlapping arguments add
                     ' the same file more than once.
-                    cList.AddRange(GetFileList(sPath, True, sExtention))
+                    cList.AddRange(GetFileList(sPath, True, sExtension))
                 Next
                 If cList.Count > 0 Then
                     ' No arguments or no matching files return Nothing, not an empty array.
@@ -294,13 +294,13 @@ Public Class FileUtil
     ' ファイルパスから拡張子を返す
     '==============================================================================
     Public Shared Function GetFileExtension(ByVal sPath As String, _
-                                            Optional ByVal bDod As Boolean = True) As String
+                                            Optional ByVal bDot As Boolean = True) As String
         Try
             GetFileExtension = ""
             ' A missing file gives "" even when the path text has an extension.
             If FileExists(sPath) Then
                 Dim sString As String = My.Computer.FileSystem.GetFileInfo(sPath).Extension
-                If bDod = False Then
+                If bDot = False Then
                     If sString.Length > 0 Then
                         ' Drops the dot: ".txt" becomes "txt".
                         sString = sString.Substring(1)

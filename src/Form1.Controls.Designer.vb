@@ -39,7 +39,7 @@ Partial Class Form1
     Friend WithEvents cmsRegSample_nUp As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripMenuItem7 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents cmsRegSample_n_m As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents grpSerchOption As System.Windows.Forms.GroupBox
+    Friend WithEvents grpSearchOption As System.Windows.Forms.GroupBox
     Friend WithEvents btnSearchOption As System.Windows.Forms.Button
     Friend WithEvents pnlSearch As System.Windows.Forms.Panel
     Friend WithEvents chkSearchShape As System.Windows.Forms.CheckBox

@@ -21,7 +21,7 @@ Partial Class Form1
         Me.btnSearchOption = New System.Windows.Forms.Button
         Me.pnlSearch = New System.Windows.Forms.Panel
         Me.lvwSearch = New Syreza.ListViewFile
-        Me.grpSerchOption = New System.Windows.Forms.GroupBox
+        Me.grpSearchOption = New System.Windows.Forms.GroupBox
         Me.Label7 = New System.Windows.Forms.Label
         Me.chkWide = New System.Windows.Forms.CheckBox
         Me.btnRegSample = New System.Windows.Forms.Button
@@ -72,7 +72,7 @@ Partial Class Form1
         Me.mnuOption = New System.Windows.Forms.ToolStripMenuItem
         Me.mnuHelps = New System.Windows.Forms.ToolStripMenuItem
         Me.mnuVersion = New System.Windows.Forms.ToolStripMenuItem
-        Me.cmsviwExcel = New System.Windows.Forms.ContextMenuStrip(Me.components)
+        Me.cmsList = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.cmsSearchOpen = New System.Windows.Forms.ToolStripMenuItem
         Me.cmsSearchOpenReadOnly = New System.Windows.Forms.ToolStripMenuItem
         Me.ToolStripMenuItem5 = New System.Windows.Forms.ToolStripSeparator
@@ -110,12 +110,12 @@ Partial Class Form1
         Me.tabSyori.SuspendLayout()
         Me.tabSearch.SuspendLayout()
         Me.pnlSearch.SuspendLayout()
-        Me.grpSerchOption.SuspendLayout()
+        Me.grpSearchOption.SuspendLayout()
         Me.grpTarget.SuspendLayout()
         Me.grpSearch.SuspendLayout()
         Me.stbWindow.SuspendLayout()
         Me.MenuStrip1.SuspendLayout()
-        Me.cmsviwExcel.SuspendLayout()
+        Me.cmsList.SuspendLayout()
         Me.cmsTaskTray.SuspendLayout()
         Me.cmsRegSample.SuspendLayout()
         Me.SuspendLayout()
@@ -253,7 +253,7 @@ Partial Class Form1
                     Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.pnlSearch.Controls.Add(Me.lvwSearch)
-        Me.pnlSearch.Controls.Add(Me.grpSerchOption)
+        Me.pnlSearch.Controls.Add(Me.grpSearchOption)
         Me.pnlSearch.Location = New System.Drawing.Point(3, 47)
         Me.pnlSearch.Name = "pnlSearch"
         Me.pnlSearch.Size = New System.Drawing.Size(563, 234)
@@ -277,23 +277,23 @@ Partial Class Form1
         Me.lvwSearch.UseCompatibleStateImageBehavior = False
         Me.lvwSearch.View = System.Windows.Forms.View.Details
         '
-        'grpSerchOption
+        'grpSearchOption
         '
-        Me.grpSerchOption.Controls.Add(Me.Label7)
-        Me.grpSerchOption.Controls.Add(Me.chkWide)
-        Me.grpSerchOption.Controls.Add(Me.btnRegSample)
-        Me.grpSerchOption.Controls.Add(Me.cboUpDown)
-        Me.grpSerchOption.Controls.Add(Me.chkRegEx)
-        Me.grpSerchOption.Controls.Add(Me.chkUpLow)
-        Me.grpSerchOption.Controls.Add(Me.Label5)
-        Me.grpSerchOption.Controls.Add(Me.grpTarget)
-        Me.grpSerchOption.Dock = System.Windows.Forms.DockStyle.Top
-        Me.grpSerchOption.Location = New System.Drawing.Point(0, 0)
-        Me.grpSerchOption.Name = "grpSerchOption"
-        Me.grpSerchOption.Size = New System.Drawing.Size(563, 83)
-        Me.grpSerchOption.TabIndex = 0
-        Me.grpSerchOption.TabStop = False
-        Me.grpSerchOption.Text = "       オプション"
+        Me.grpSearchOption.Controls.Add(Me.Label7)
+        Me.grpSearchOption.Controls.Add(Me.chkWide)
+        Me.grpSearchOption.Controls.Add(Me.btnRegSample)
+        Me.grpSearchOption.Controls.Add(Me.cboUpDown)
+        Me.grpSearchOption.Controls.Add(Me.chkRegEx)
+        Me.grpSearchOption.Controls.Add(Me.chkUpLow)
+        Me.grpSearchOption.Controls.Add(Me.Label5)
+        Me.grpSearchOption.Controls.Add(Me.grpTarget)
+        Me.grpSearchOption.Dock = System.Windows.Forms.DockStyle.Top
+        Me.grpSearchOption.Location = New System.Drawing.Point(0, 0)
+        Me.grpSearchOption.Name = "grpSearchOption"
+        Me.grpSearchOption.Size = New System.Drawing.Size(563, 83)
+        Me.grpSearchOption.TabIndex = 0
+        Me.grpSearchOption.TabStop = False
+        Me.grpSearchOption.Text = "       オプション"
         '
         'Label7
         '
@@ -655,11 +655,11 @@ Partial Class Form1
         Me.mnuVersion.Size = New System.Drawing.Size(155, 22)
         Me.mnuVersion.Text = "バージョン情報(&A)"
         '
-        'cmsviwExcel
+        'cmsList
         '
-        Me.cmsviwExcel.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.cmsSearchOpen, Me.cmsSearchOpenReadOnly, Me.ToolStripMenuItem5, Me.cmsCopy, Me.cmsDel, Me.ToolStripSeparator4, Me.cmsAllSelect})
-        Me.cmsviwExcel.Name = "ContextMenuStrip1"
-        Me.cmsviwExcel.Size = New System.Drawing.Size(182, 126)
+        Me.cmsList.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.cmsSearchOpen, Me.cmsSearchOpenReadOnly, Me.ToolStripMenuItem5, Me.cmsCopy, Me.cmsDel, Me.ToolStripSeparator4, Me.cmsAllSelect})
+        Me.cmsList.Name = "ContextMenuStrip1"
+        Me.cmsList.Size = New System.Drawing.Size(182, 126)
         '
         'cmsSearchOpen
         '
@@ -867,8 +867,8 @@ Partial Class Form1
         Me.tabSyori.ResumeLayout(False)
         Me.tabSearch.ResumeLayout(False)
         Me.pnlSearch.ResumeLayout(False)
-        Me.grpSerchOption.ResumeLayout(False)
-        Me.grpSerchOption.PerformLayout()
+        Me.grpSearchOption.ResumeLayout(False)
+        Me.grpSearchOption.PerformLayout()
         Me.grpTarget.ResumeLayout(False)
         Me.grpTarget.PerformLayout()
         Me.grpSearch.ResumeLayout(False)
@@ -877,7 +877,7 @@ Partial Class Form1
         Me.stbWindow.PerformLayout()
         Me.MenuStrip1.ResumeLayout(False)
         Me.MenuStrip1.PerformLayout()
-        Me.cmsviwExcel.ResumeLayout(False)
+        Me.cmsList.ResumeLayout(False)
         Me.cmsTaskTray.ResumeLayout(False)
         Me.cmsRegSample.ResumeLayout(False)
         Me.ResumeLayout(False)

@@ -194,7 +194,7 @@ Partial Public Class Form1
     Private Sub Shell_WordFile(ByVal lvwSelect As ListView, ByVal bReadOnly As Boolean)
         If lvwSelect.SelectedItems.Count <= 0 Then Exit Sub
         Dim sPreDoc As String = ""
-        Dim objWord As Object = Nothing
+        Dim objDoc As Object = Nothing
         Dim objRange As Object = Nothing
         Dim objShapes As Object = Nothing
         Dim objRowCell As Object = Nothing
@@ -203,7 +203,7 @@ Partial Public Class Form1
             Dim sDoc As String
             Dim sPara As String
             Dim sParentShape As String
-            Dim iParaNo As String
+            Dim sParaNo As String
             Dim sSplitParaNo() As String
             For Each lvwItem In lvwSelect.SelectedItems
                 ' Search-list rows only name a document, so there is no passage to select.
@@ -211,11 +211,11 @@ Partial Public Class Form1
                 If lvwSelect.Name = lvwSearch.Name Then             '文章読み取り検索時
                     sDoc = FileUtil.CombinePath(lvwItem.Text, lvwItem.SubItems(C_S_COL_NAME).Text)
                     sPara = ""
-                    iParaNo = "0"
+                    sParaNo = "0"
                 Else                                                '文字置換時
                     sDoc = FileUtil.CombinePath(lvwItem.SubItems(C_R_COL_PATH).Text, lvwItem.SubItems(C_R_COL_NAME).Text)
                     sPara = lvwItem.SubItems(C_R_COL_TARGET).Text
-                    iParaNo = lvwItem.SubItems(C_R_COL_POSITION).Text
+                    sParaNo = lvwItem.SubItems(C_R_COL_POSITION).Text
                 End If
                 If Not sPreDoc = sDoc Then
                     If Not OfficeUtil.DOC_Open_File(sDoc, 0, bReadOnly, False, Setting.txtPassword) Then Exit For
@@ -224,14 +224,14 @@ Partial Public Class Form1
                 If lvwSelect.Name = lvwReplace.Name Then            '文字置換の場合取消線を設定
                     ' Selection and colouring are always applied to the first document in Word's
                     ' collection.
-                    objWord = OfficeUtil.wdDocs.Item(1)
+                    objDoc = OfficeUtil.wdDocs.Item(1)
                     ' Table passages contain "[Table " and keep their location in the position column as
                     ' comma-separated table, row and column numbers, so "2,3,1" selects table 2,
                     ' row 3, column 1. This test must come before the plain "[" test below,
                     ' because table text also contains "[".
                     If sPara.IndexOf("[Table ") >= 0 Then          'テーブルの行ならセルを選択する
-                        sSplitParaNo = Split(iParaNo, ",")
-                        objRowCell = objWord.Tables.Item(Integer.Parse(sSplitParaNo(0))).Cell(Integer.Parse(sSplitParaNo(1)), Integer.Parse(sSplitParaNo(2)))
+                        sSplitParaNo = Split(sParaNo, ",")
+                        objRowCell = objDoc.Tables.Item(Integer.Parse(sSplitParaNo(0))).Cell(Integer.Parse(sSplitParaNo(1)), Integer.Parse(sSplitParaNo(2)))
                         objRowCell.Select()
                         ' The item is selected again after the GoTo so that the selection ends on
                         ' the target.
@@ -242,16 +242,16 @@ Partial Public Class Form1
                         ' Errors while walking the shapes are swallowed, so a missing or renamed
                         ' shape does not stop the remaining selected rows.
                         Try
-                            For Each objShapes In objWord.Shapes
-                                If objShapes.Name = iParaNo Then
+                            For Each objShapes In objDoc.Shapes
+                                If objShapes.Name = sParaNo Then
                                     If Setting.chkReadOnlyBC Then objShapes.TextFrame.TextRange.Font.Color = RGB(Setting.cReadOnlyBC.R, Setting.cReadOnlyBC.G, Setting.cReadOnlyBC.B)
                                     Exit For        'Exit for の理由：表切り取り時にコピー表のシェイプ(ex.テーブル 3)もチェックしちゃう為
                                 End If
                             Next
                             ' If no shape carries the parent name, nothing is selected and only
                             ' the colour set above remains.
-                            sParentShape = OfficeUtil.GetParentShapeName(objWord.Shapes, iParaNo)
-                            For Each objShapes In objWord.Shapes
+                            sParentShape = OfficeUtil.GetParentShapeName(objDoc.Shapes, sParaNo)
+                            For Each objShapes In objDoc.Shapes
                                 If objShapes.Name = sParentShape Then       '親シェイプが存在すれば親シェイプを優先選択
                                     objShapes.Select()
                                     OfficeUtil.wdApp.Selection.GoTo(OfficeUtil.wdGoToObject)
@@ -264,7 +264,7 @@ Partial Public Class Form1
                             OfficeUtil.MRComObject(objShapes)
                         End Try
                     Else
-                        objRange = objWord.Paragraphs.Item(Integer.Parse(iParaNo)).Range
+                        objRange = objDoc.Paragraphs.Item(Integer.Parse(sParaNo)).Range
                         objRange.Select()
                         OfficeUtil.wdApp.Selection.GoTo(OfficeUtil.wdGoToObject)
                         objRange.Select()
@@ -280,7 +280,7 @@ Partial Public Class Form1
             OfficeUtil.DOC_Close_App()
             Throw
         Finally
-            OfficeUtil.MRComObject(objWord)
+            OfficeUtil.MRComObject(objDoc)
             OfficeUtil.MRComObject(objShapes)
             OfficeUtil.MRComObject(objRange)
         End Try
@@ -295,15 +295,15 @@ Partial Public Class Form1
         Dim sbX As New StringBuilder
         ' Counts the pasted rows: one title, one header and one per result, so 10 results give 12
         ' rows for the text-format range.
-        Dim iPagePos As Integer = 0
+        Dim iRowCount As Integer = 0
         sbX.AppendLine("文字列「" + Me.txtSearch.Text + "」の検索結果")
-        iPagePos += 1
+        iRowCount += 1
         For iPos As Integer = C_R_COL_PATH To C_R_COL_REP_VALUE
             ' Only the columns from the folder to the replaced value are exported; No and Index are left out.
             sbX.Append(Me.lvwReplace.Columns(iPos).Text + Chr(9))
         Next
         sbX.AppendLine()
-        iPagePos += 1
+        iRowCount += 1
         With Me.lvwReplace
             Dim lvwItem As ListViewItem
             For Each lvwItem In .Items
@@ -314,7 +314,7 @@ Partial Public Class Form1
                     sbX.Append(Replace(lvwItem.SubItems(iPos).Text, Chr(10), "") + Chr(9))
                 Next
                 sbX.AppendLine()
-                iPagePos += 1
+                iRowCount += 1
             Next
         End With
         Dim objWorkSheets As Object = Nothing
@@ -326,17 +326,17 @@ Partial Public Class Form1
             If Not OfficeUtil.XLS_Open_Add() Then Exit Sub
             objWorkSheets = OfficeUtil.xlBook.Worksheets
             objWorkSheet = objWorkSheets.Item(1)
-            objRange = objWorkSheet.Range("A1", OfficeUtil.XLS_Get_Address(iPagePos, 5))
+            objRange = objWorkSheet.Range("A1", OfficeUtil.XLS_Get_Address(iRowCount, 5))
             ' Formatting the cells as text before the paste keeps Excel from turning values into
             ' numbers or dates.
             objRange.NumberFormatLocal = "@"
             ' Each range is released before the variable is reused; otherwise the earlier COM
             ' reference would never be freed.
             OfficeUtil.MRComObject(objRange)
-            ' Row 2 holds the column headers and gets the fill colour.
+            ' Row 2 holds the column headers and gets the grey fill (colour index 15).
             objRange = objWorkSheet.Range("A2", OfficeUtil.XLS_Get_Address(2, 5))
             objInterior = objRange.Interior
-            objInterior.ColorIndex = C_SRARCH_MIN
+            objInterior.ColorIndex = 15
             OfficeUtil.MRComObject(objInterior)
             OfficeUtil.MRComObject(objRange)
             ' The title in row 1 is merged across columns A to E.

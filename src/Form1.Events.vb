@@ -198,14 +198,14 @@ Partial Public Class Form1
 
             '右クリックは内容表示
             If e.Button = MouseButtons.Right Then
-                ' Both lists share cmsviwExcel. Each handler sets the caption and all three extra
+                ' Both lists share cmsList. Each handler sets the caption and all three extra
                 ' items, because the last list to open the menu left them in its own state. The
                 ' search list only offers copying the full path.
                 Me.cmsCopy.Text = "フルパスをコピーする(&C)"
                 Me.cmsCopyLine.Visible = False
                 Me.cmsCopyFull.Visible = False
                 Me.cmsCopyValue.Visible = False
-                Me.cmsviwExcel.Show(System.Windows.Forms.Control.MousePosition)
+                Me.cmsList.Show(System.Windows.Forms.Control.MousePosition)
             End If
         Catch ex As Exception
             ErrException(ex)
@@ -248,7 +248,7 @@ Partial Public Class Form1
                 Me.cmsCopyLine.Visible = True
                 Me.cmsCopyFull.Visible = True
                 Me.cmsCopyValue.Visible = True
-                Me.cmsviwExcel.Show(System.Windows.Forms.Control.MousePosition)
+                Me.cmsList.Show(System.Windows.Forms.Control.MousePosition)
             End If
         Catch ex As Exception
             ErrException(ex)

@@ -11,9 +11,9 @@ Partial Public Class Form1
 
 		Dim iCol As Integer
 		Dim iRow As Integer
-		Dim xlRngVal As Object = Nothing
-		Dim xlCell1 As Object = Nothing
-		Dim xlCell2 As Object = Nothing
+		Dim xlSheets As Object = Nothing
+		Dim xlSheet As Object = Nothing
+		Dim xlRange As Object = Nothing
 		Dim bState As Boolean = True
 		' Object, not Array: a single cell's Value is a scalar and is refused below, not cast.
 		Dim vValues As Object = Nothing
@@ -27,9 +27,9 @@ Partial Public Class Form1
 				Exit Try
 			End If
 
-			xlRngVal = OfficeUtil.xlBook.Worksheets
-			xlCell1 = xlRngVal.Item(1)
-			OfficeUtil.XLS_Last_Cell(xlCell1, iCol, iRow)
+			xlSheets = OfficeUtil.xlBook.Worksheets
+			xlSheet = xlSheets.Item(1)
+			OfficeUtil.XLS_Last_Cell(xlSheet, iCol, iRow)
 
 			' A template must have exactly two columns: search words in column 1 and replacements
 			' in column 2.
@@ -37,13 +37,13 @@ Partial Public Class Form1
 				bState = False
 			End If
 
-			With xlCell1
-				xlCell2 = .Range(.Cells(1, 1), .Cells(iRow, iCol))
+			With xlSheet
+				xlRange = .Range(.Cells(1, 1), .Cells(iRow, iCol))
 
 				' A range of a single cell returns a scalar rather than an array, so that case is
 				' rejected.
-				If IsArray(xlCell2.Value) Then
-					vValues = xlCell2.Value
+				If IsArray(xlRange.Value) Then
+					vValues = xlRange.Value
 				Else
 					bState = False
 				End If
@@ -56,38 +56,38 @@ Partial Public Class Form1
 
 			Dim iCnt As Integer = 1
 
-			Dim S1 As New System.Text.StringBuilder()
+			Dim sbSearch As New System.Text.StringBuilder()
 
 			' The Excel value array is 1-based. Rows are joined with "|", and empty cells become
 			' "". Example: rows (a,x) and (b,y) give "a|b" and "x|y".
 			For iY As Integer = 1 To iRow
-				S1.Append(CheckUtil.IsNothingEx(vValues.GetValue(iY, iCnt), "") & "|")
+				sbSearch.Append(CheckUtil.IsNothingEx(vValues.GetValue(iY, iCnt), "") & "|")
 			Next
 			' This drops the trailing separator.
-			S1.Remove(S1.Length - 1, 1)
+			sbSearch.Remove(sbSearch.Length - 1, 1)
 
 			iCnt = 2
 
-			Dim S2 As New System.Text.StringBuilder()
+			Dim sbReplace As New System.Text.StringBuilder()
 
 			For iY As Integer = 1 To iRow
-				S2.Append(CheckUtil.IsNothingEx(vValues.GetValue(iY, iCnt), "") & "|")
+				sbReplace.Append(CheckUtil.IsNothingEx(vValues.GetValue(iY, iCnt), "") & "|")
 			Next
-			S2.Remove(S2.Length - 1, 1)
+			sbReplace.Remove(sbReplace.Length - 1, 1)
 
-			cboSearch.Text = S1.ToString
-			cboReplace.Text = S2.ToString
+			cboSearch.Text = sbSearch.ToString
+			cboReplace.Text = sbReplace.ToString
 
-			S1 = Nothing
-			S2 = Nothing
+			sbSearch = Nothing
+			sbReplace = Nothing
 
 		Finally
 
 			' COM objects are released in reverse order of acquisition, whether the load failed or
 			' succeeded.
-			OfficeUtil.MRComObject(xlCell2)
-			OfficeUtil.MRComObject(xlCell1)
-			OfficeUtil.MRComObject(xlRngVal)
+			OfficeUtil.MRComObject(xlRange)
+			OfficeUtil.MRComObject(xlSheet)
+			OfficeUtil.MRComObject(xlSheets)
 
 			' This runs after every path, including the early Exit Try and an exception, so Excel
 			' is always closed.
@@ -99,13 +99,13 @@ Partial Public Class Form1
 
 	Private Sub Context_Copy()
 		Dim Buf As System.Text.StringBuilder = New System.Text.StringBuilder
-		Dim lv1 As ListViewItem
+		Dim lvwItem As ListViewItem
 		' File paths are copied only from the file list tab.
 		If Me.tabSyori.SelectedIndex = 0 Then
-			For Each lv1 In Me.lvwSearch.SelectedItems
+			For Each lvwItem In Me.lvwSearch.SelectedItems
 				'//--------------------------------------------------------------
 				'// ディレクトリ＋ファイル名
-				Buf.AppendLine(FileUtil.CombinePath(lv1.Text, lv1.SubItems(C_S_COL_NAME).Text))
+				Buf.AppendLine(FileUtil.CombinePath(lvwItem.Text, lvwItem.SubItems(C_S_COL_NAME).Text))
 			Next
 			' Clipboard.SetText throws on an empty string, so nothing is copied when no row is
 			' selected.
@@ -117,23 +117,23 @@ Partial Public Class Form1
 
 	Private Sub Context_CopyLine()
 		Dim Buf As System.Text.StringBuilder = New System.Text.StringBuilder
-		Dim lv1 As ListViewItem
-		For Each lv1 In Me.lvwReplace.SelectedItems
+		Dim lvwItem As ListViewItem
+		For Each lvwItem In Me.lvwReplace.SelectedItems
 			'//--------------------------------------------------------------
 			'// 行
-			Buf.Append(lv1.SubItems(C_R_COL_NO).Text & vbTab)
+			Buf.Append(lvwItem.SubItems(C_R_COL_NO).Text & vbTab)
 			'//--------------------------------------------------------------
 			'// ディレクトリ
-			Buf.Append(lv1.SubItems(C_R_COL_PATH).Text & vbTab)
+			Buf.Append(lvwItem.SubItems(C_R_COL_PATH).Text & vbTab)
 			'//--------------------------------------------------------------
 			'// ファイル名
-			Buf.Append(lv1.SubItems(C_R_COL_NAME).Text & vbTab)
+			Buf.Append(lvwItem.SubItems(C_R_COL_NAME).Text & vbTab)
 			'//--------------------------------------------------------------
 			'// 対象
-			Buf.Append(lv1.SubItems(C_R_COL_TARGET).Text & vbTab)
+			Buf.Append(lvwItem.SubItems(C_R_COL_TARGET).Text & vbTab)
 			'//--------------------------------------------------------------
 			'// 値
-			Buf.Append(lv1.SubItems(C_R_COL_VALUE).Text & vbTab)
+			Buf.Append(lvwItem.SubItems(C_R_COL_VALUE).Text & vbTab)
 			Buf.AppendLine()
 		Next
 		If Buf.Length <> 0 Then Clipboard.SetText(Buf.ToString)
@@ -141,20 +141,20 @@ Partial Public Class Form1
 
 	Private Sub Context_CopyFull()
 		Dim Buf As System.Text.StringBuilder = New System.Text.StringBuilder
-		Dim lv1 As ListViewItem
-		For Each lv1 In Me.lvwReplace.SelectedItems
+		Dim lvwItem As ListViewItem
+		For Each lvwItem In Me.lvwReplace.SelectedItems
 			'//--------------------------------------------------------------
 			'// ディレクトリ＋ファイル名
-			Buf.AppendLine(FileUtil.CombinePath(lv1.SubItems(C_R_COL_PATH).Text, lv1.SubItems(C_R_COL_NAME).Text))
+			Buf.AppendLine(FileUtil.CombinePath(lvwItem.SubItems(C_R_COL_PATH).Text, lvwItem.SubItems(C_R_COL_NAME).Text))
 		Next
 		If Buf.Length <> 0 Then Clipboard.SetText(Buf.ToString)
 	End Sub
 
 	Private Sub Context_CopyValue()
 		Dim Buf As System.Text.StringBuilder = New System.Text.StringBuilder
-		Dim lv1 As ListViewItem
-		For Each lv1 In Me.lvwReplace.SelectedItems
-			Buf.AppendLine(lv1.SubItems(C_R_COL_VALUE).Text)
+		Dim lvwItem As ListViewItem
+		For Each lvwItem In Me.lvwReplace.SelectedItems
+			Buf.AppendLine(lvwItem.SubItems(C_R_COL_VALUE).Text)
 		Next
 		If Buf.Length <> 0 Then Clipboard.SetText(Buf.ToString)
 	End Sub
@@ -186,7 +186,7 @@ Partial Public Class Form1
 	'// 検索開始処理
 	Private Function Search_Word() As Boolean
 
-		Dim sRet As Boolean = False
+		Dim bRet As Boolean = False
 
 		If Me.lvwSearch.Items.Count <= 0 Then
 			MsgBox("Wordファイルが指定されていません。" & vbCrLf & _
@@ -267,7 +267,7 @@ Partial Public Class Form1
 		clsSearch.WindowState = Me.WindowState
 
 		'//ワード検索開始
-		sRet = clsSearch.Search_Word_Files(objDialog)
+		bRet = clsSearch.Search_Word_Files(objDialog)
 
 		Me.Cursor = Cursors.Default
 
@@ -282,7 +282,7 @@ Partial Public Class Form1
 			Me.tssLabel.Text = "検索を終了しました。[件数：" & Me.lvwReplace.Items.Count & "]"
 		End If
 		' On failure the file tab and search box get focus again, so the input can be corrected.
-		If sRet Then
+		If bRet Then
 			Me.cboReplace.Focus()
 		Else
 			Me.tabSyori.SelectedIndex = 0
@@ -307,7 +307,7 @@ Partial Public Class Form1
 			End If
 		End With
 
-		Return sRet
+		Return bRet
 
 	End Function
 
@@ -315,26 +315,26 @@ Partial Public Class Form1
 	'// 置換開始処理
 	Private Function Replace_Word() As Boolean
 
-		Dim sRet As Boolean
+		Dim bRet As Boolean
 		Dim cnt As Integer = 0
 		Dim lv As ListViewItem
 
-		sRet = True
+		bRet = True
 
 		'//同じでないとエラー
 		If tBgw.cmbSearch <> Me.cboSearch.Text Then
-			sRet = False
+			bRet = False
 		ElseIf tBgw.cboUpDown <> Me.cboUpDown.SelectedIndex Then
-			sRet = False
+			bRet = False
 		ElseIf tBgw.chkUpLow <> Me.chkUpLow.Checked Then
-			sRet = False
+			bRet = False
 		ElseIf tBgw.chkWide <> Me.chkWide.Checked Then
-			sRet = False
+			bRet = False
 		ElseIf tBgw.chkRegEx <> Me.chkRegEx.Checked Then
-			sRet = False
+			bRet = False
 		End If
 
-		If sRet = False Then
+		If bRet = False Then
 			MsgBox("検索条件と検索結果が一致しません。再度検索してください。", _
 			  MsgBoxStyle.Exclamation, AppUtil.Title)
 			Exit Function
@@ -529,8 +529,8 @@ Partial Public Class Form1
 	End Sub
 
 
-	Private Sub Add_cboSearch_Text(ByVal String1 As String)
-		Me.cboSearch.Text = Me.cboSearch.Text & String1
+	Private Sub Add_cboSearch_Text(ByVal sText As String)
+		Me.cboSearch.Text = Me.cboSearch.Text & sText
 		Me.cboSearch.Focus()
 
 		' The caret is moved to the end so that further appended text follows the existing text.
@@ -540,14 +540,14 @@ Partial Public Class Form1
 	End Sub
 
 	Private Sub SetSearchOptionDisp(bVisible As Boolean)
-		With Me.grpSerchOption
+		With Me.grpSearchOption
 			If bVisible = True Then
-				.Height = C_SRARCH_MAX
+				.Height = C_SEARCH_MAX
 				.Enabled = True
 
 				Me.btnSearchOption.Text = "-"
 			Else
-				.Height = C_SRARCH_MIN
+				.Height = C_SEARCH_MIN
 				.Enabled = False
 				Me.btnSearchOption.Text = "+"
 			End If
@@ -556,21 +556,21 @@ Partial Public Class Form1
 
 	Private Function Check_Replace() As Boolean
 
-		Dim lv1 As ListViewItem
+		Dim lvwItem As ListViewItem
 
 		'// AllData
-		For Each lv1 In Me.lvwReplace.Items
+		For Each lvwItem In Me.lvwReplace.Items
 
-			If lv1.BackColor.ToArgb() <> C_ROW_REPLACE.ToArgb() Then
+			If lvwItem.BackColor.ToArgb() <> C_ROW_REPLACE.ToArgb() Then
 
 				' The replaced-value column gets a preview of each not-yet-replaced row. It is later passed on as
 				' RepValue.
-				lv1.SubItems(C_R_COL_REP_VALUE).Text = Replace_Target(lv1.SubItems(C_R_COL_VALUE).Text)
+				lvwItem.SubItems(C_R_COL_REP_VALUE).Text = Replace_Target(lvwItem.SubItems(C_R_COL_VALUE).Text)
 
 			End If
 
 		Next
-		lv1 = Nothing
+		lvwItem = Nothing
 
 	End Function
 
@@ -583,10 +583,10 @@ Partial Public Class Form1
 		Dim sChar As String
 		Dim sNext As String
 		Dim Mtc As System.Text.RegularExpressions.Match
-		Dim sTarget1 As String = sTarget
+		Dim sResult As String = sTarget
 		Dim aSearch() As String
 		Dim aReplace() As String
-		Dim S1 As System.Text.StringBuilder
+		Dim sbMarked As System.Text.StringBuilder
 
 		If tBgw.chkRegEx = True Then
 
@@ -600,7 +600,7 @@ Partial Public Class Form1
 
 			' In regex mode the whole search text is one pattern, so "|" means alternation there.
 			' The whole replace text is applied to every match in one call.
-			sTarget1 = oRegExp.Replace(sTarget1, tBgw.cmbReplace)
+			sResult = oRegExp.Replace(sResult, tBgw.cmbReplace)
 
 		Else
 
@@ -612,12 +612,12 @@ Partial Public Class Form1
 			' pair produced. Example: search "a|b", replace "b|c" turns "ab" into "b\0b", then
 			' "b\0c\0", and finally "bc" rather than "cc".
 			For cnt = 0 To UBound(aSearch)
-				S1 = New System.Text.StringBuilder
+				sbMarked = New System.Text.StringBuilder
 
 				For Each sChar In aReplace(cnt).ToCharArray
-					S1.Append(sChar & vbNullChar)
+					sbMarked.Append(sChar & vbNullChar)
 				Next
-				aReplace(cnt) = S1.ToString
+				aReplace(cnt) = sbMarked.ToString
 				Try
 					Make_Regex(aSearch(cnt), tBgw.chkWide, tBgw.chkUpLow, False, tBgw.chkRegEx)
 				Catch ex As Exception
@@ -628,15 +628,15 @@ Partial Public Class Form1
 				i = 0
 
 				Do
-					Mtc = oRegExp.Match(sTarget1, i)
+					Mtc = oRegExp.Match(sResult, i)
 
 					If Mtc.Success = False Then
 						Exit Do
 					End If
 
 					sNext = ""
-					If sTarget1.Length > Mtc.Index + Mtc.Length Then
-						sNext = sTarget1.Substring(Mtc.Index + Mtc.Length, 1)
+					If sResult.Length > Mtc.Index + Mtc.Length Then
+						sNext = sResult.Substring(Mtc.Index + Mtc.Length, 1)
 					End If
 
 					' A match followed by the marker is text inserted by an earlier pair, so it is
@@ -644,13 +644,13 @@ Partial Public Class Form1
 					If sNext <> vbNullChar Then
 						' The count of 1 and the start at Mtc.Index mean only this match is
 						' replaced; the rest of the string is scanned again in the next pass.
-						sTarget1 = oRegExp.Replace(sTarget1, aReplace(cnt), 1, Mtc.Index)
+						sResult = oRegExp.Replace(sResult, aReplace(cnt), 1, Mtc.Index)
 					End If
 
 					' The next scan starts after the inserted replacement, or after a match left as
 					' is, so neither is matched again; an empty match moves on one more character.
 					i = Mtc.Index + If(sNext <> vbNullChar, aReplace(cnt).Length, Mtc.Length) + If(Mtc.Length = 0, 1, 0)
-					If i > sTarget1.Length Then Exit Do
+					If i > sResult.Length Then Exit Do
 
 				Loop
 
@@ -658,11 +658,11 @@ Partial Public Class Form1
 
 			' This removes the markers once all pairs are done; the result is the plain
 			' replaced text.
-			sTarget1 = Replace(sTarget1, vbNullChar, "")
+			sResult = Replace(sResult, vbNullChar, "")
 
 		End If
 
-		Replace_Target = sTarget1
+		Replace_Target = sResult
 
 	End Function
 

@@ -53,7 +53,7 @@ Partial Public Class Form1
     Friend WithEvents mnuWeisu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuSeisu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents lvwSearch As ListViewFile
-    Friend WithEvents cmsviwExcel As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents cmsList As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents cmsSearchOpen As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents cmsSearchOpenReadOnly As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents cmsTaskTray As System.Windows.Forms.ContextMenuStrip
@@ -74,8 +74,8 @@ Partial Public Class Form1
     Private listViewItemSorter As ListViewItemComparer
 
 #Region "定数"
-    Private Const C_SRARCH_MIN As Integer = 15
-    Private Const C_SRARCH_MAX As Integer = 83
+    Private Const C_SEARCH_MIN As Integer = 15
+    Private Const C_SEARCH_MAX As Integer = 83
 
     ''' <summary>
     ''' These column indexes run from 0 to 6 without gaps, so the list they index must keep its

@@ -115,16 +115,16 @@ Public Class IniUtil
     Public Shared Sub SetArray2(ByVal sApp As String, ByVal aList As Array, ByVal sPath As String)
         Dim iCntX As Integer
         Dim iCntY As Integer
-        Dim iLenghtX As Integer
-        Dim iLenghtY As Integer
+        Dim iLengthX As Integer
+        Dim iLengthY As Integer
 
-        iLenghtX = aList.GetLength(0)
-        iLenghtY = aList.GetLength(1)
-        SetInteger(sApp, "X", iLenghtX, sPath)
-        SetInteger(sApp, "Y", iLenghtY, sPath)
-        If ((iLenghtX > -1) And (iLenghtY > -1)) Then
-            For iCntX = 0 To iLenghtX - 1 Step 1
-                For iCntY = 0 To iLenghtY - 1 Step 1
+        iLengthX = aList.GetLength(0)
+        iLengthY = aList.GetLength(1)
+        SetInteger(sApp, "X", iLengthX, sPath)
+        SetInteger(sApp, "Y", iLengthY, sPath)
+        If ((iLengthX > -1) And (iLengthY > -1)) Then
+            For iCntX = 0 To iLengthX - 1 Step 1
+                For iCntY = 0 To iLengthY - 1 Step 1
                     ' Cells are keyed "row,column", for example "1,0", and stored as ToString
                     ' text.
                     SetString(sApp, iCntX & "," & iCntY, aList.GetValue(iCntX, iCntY).ToString(), sPath)
@@ -347,7 +347,7 @@ Public Class IniUtil
     ''' property name. Instance and static properties are included, public or not. Each current
     ''' value is the default, so properties with no entry keep their value.
     ''' </summary>
-    Public Shared Sub [Get_OptionSetting](ByRef oClass As Object, ByVal sPath As String)
+    Public Shared Sub Get_OptionSetting(ByRef oClass As Object, ByVal sPath As String)
         Dim pAClass As Reflection.PropertyInfo
         Dim sType As String
         Dim iInt As Integer
@@ -398,7 +398,7 @@ Public Class IniUtil
     ''' Mirrors Get_OptionSetting with the same section, keys and type rules, so a save followed by
     ''' a load returns the same values.
     ''' </summary>
-    Public Shared Sub [Set_OptionSetting](ByVal oClass As Object, ByVal sPath As String)
+    Public Shared Sub Set_OptionSetting(ByVal oClass As Object, ByVal sPath As String)
         Dim pAClass As Reflection.PropertyInfo
         Dim sType As String
 

@@ -103,9 +103,9 @@ Public Class ListViewFile
         Try
             Dim iIndex As Integer = -1
             With Me
-                Dim ListViewItem As ListViewItem = .GetItemAt(e.X, e.Y)
-                If Not ListViewItem Is Nothing Then
-                    iIndex = ListViewItem.Index
+                Dim oItem As ListViewItem = .GetItemAt(e.X, e.Y)
+                If Not oItem Is Nothing Then
+                    iIndex = oItem.Index
                 End If
 
             End With
@@ -141,7 +141,7 @@ Public Class ListViewFile
     Private Sub ListViewFile_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop
         MyBase.BeginUpdate()
         ' Saved before switching to the wait cursor so Finally can restore it.
-        Dim Cursor As Cursor = MyBase.Cursor
+        Dim oCursor As Cursor = MyBase.Cursor
         Try
             If _FileDrop Then
                 MyBase.Cursor = Cursors.WaitCursor
@@ -176,13 +176,13 @@ Public Class ListViewFile
             ' Runs even after an exception, so BeginUpdate is always paired and the cursor
             ' restored.
             MyBase.EndUpdate()
-            MyBase.Cursor = Cursor
+            MyBase.Cursor = oCursor
         End Try
     End Sub
     ''' <summary>
     ''' ドラッグに入った
     ''' </summary>
-    Private Sub ListViewFile_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragOver
+    Private Sub ListViewFile_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragOver
         Try
             If _FileDrop Then
                 If e.Data.GetDataPresent(DataFormats.FileDrop) Then

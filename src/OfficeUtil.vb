@@ -157,9 +157,9 @@ Public Class OfficeUtil
     End Function
 
     ''' <summary>
-    ''' Depth-first search of GroupItems for a shape named sTaget.
+    ''' Depth-first search of GroupItems for a shape named sTarget.
     ''' </summary>
-    Private Shared Function CheckGroupShape(ByVal oGroupShape As Object, ByVal sTaget As String) As Boolean
+    Private Shared Function CheckGroupShape(ByVal oGroupShape As Object, ByVal sTarget As String) As Boolean
         Dim oShapes As Object = Nothing
         oShapes = oGroupShape.GroupItems
 
@@ -167,11 +167,11 @@ Public Class OfficeUtil
         Try
             For Each oGroup As Object In oShapes
                 oShape = oGroup
-                If oShape.Name = sTaget Then
+                If oShape.Name = sTarget Then
                     Return True
                 End If
                 If oShape.Type = msoGroup Then
-                    If CheckGroupShape(oShape, sTaget) Then
+                    If CheckGroupShape(oShape, sTarget) Then
                         Return True
                     End If
                 End If

@@ -33,7 +33,7 @@ Friend Class clsReplace
     '  */
     Public Shared Function Replace_Word_File(ByVal oForm As frmDialog) As Boolean
 
-        Dim sDpcPath As String = ""
+        Dim sDocPath As String = ""
         Dim bIsOpen As Boolean = False
         Dim bErrWarnTable As Boolean = False
         Dim bErrWarnShape As Boolean = False
@@ -70,7 +70,7 @@ Friend Class clsReplace
                 ' Items are expected to be grouped by file. Opening a different path first saves
                 ' and closes the previous document. If a file reappears later in the list, it is
                 ' saved and opened again.
-                If sDpcPath <> sFilePath Then    'ドキュメントが異なる場合は開く
+                If sDocPath <> sFilePath Then    'ドキュメントが異なる場合は開く
                     bIsOpen = Replace_Word_Open(sFilePath, bIsOpen)
                 End If
 
@@ -186,7 +186,7 @@ Friend Class clsReplace
                 End If
 
                 '次回ファイルパス保存
-                sDpcPath = sFilePath
+                sDocPath = sFilePath
 
             Next i
 
@@ -227,7 +227,7 @@ Friend Class clsReplace
     Private Shared Function Replace_Table(ByVal sPosition As String, _
             ByVal sValue As String, ByVal sRepValue As String) As Boolean
 
-        Dim oChar As Object = Nothing
+        Dim oTables As Object = Nothing
         Dim oCell As Object = Nothing
         Dim oTable As Object = Nothing
         Dim oRange As Object = Nothing
@@ -250,10 +250,10 @@ Friend Class clsReplace
             iColPosi = Integer.Parse(sSplitStr(2))
 
             'WORDのtablesコレクションを取得
-            oChar = wdDoc.Tables
+            oTables = wdDoc.Tables
 
             'WORDのテーブル要素を取得
-            oTable = oChar.Item(iTblPosi)
+            oTable = oTables.Item(iTblPosi)
 
             'テーブルのセル要素を取得
             oCell = oTable.Cell(iRowPosi, iColPosi)
@@ -303,7 +303,7 @@ Friend Class clsReplace
             MRComObject(oRange)
             MRComObject(oCell)
             MRComObject(oTable)
-            MRComObject(oChar)
+            MRComObject(oTables)
 
         End Try
 

@@ -161,7 +161,7 @@ Friend Class clsSearch
     Private Shared Function Search_Word() As Boolean
 
         Dim aList As New List(Of typeWordFile)
-        Dim objParNum As Object = Nothing
+        Dim objParRange As Object = Nothing
         Dim objPar As Object = Nothing
         Dim objParas As Object = Nothing
         Dim sText As String
@@ -176,8 +176,8 @@ Friend Class clsSearch
             ' Position.
             For iPar As Integer = 1 To objParas.Count
                 objPar = objParas.Item(iPar)
-                objParNum = objPar.Range
-                sText = objParNum.Text.ToString()
+                objParRange = objPar.Range
+                sText = objParRange.Text.ToString()
                 tWord = New typeWordFile
 
                 ' 行末の改行は除外
@@ -198,15 +198,15 @@ Friend Class clsSearch
 
                         ' This second check keeps table text out of the body results, so each
                         ' table hit is reported only once, by Search_Table.
-                        If Not Boolean.Parse(objParNum.Information(wdWithInTable).ToString()) Then
+                        If Not Boolean.Parse(objParRange.Information(wdWithInTable).ToString()) Then
 
                             tWord.Value = sText
                             tWord.Position = iPar.ToString()
                             ' Target uses the page of the range end and the line of its first
                             ' character. For example, "3 ページ 12 行".
-                            tWord.Target = objParNum.Information(wdActiveEndPageNumber).ToString() & _
+                            tWord.Target = objParRange.Information(wdActiveEndPageNumber).ToString() & _
                                         " ページ " & _
-                                        objParNum.Information(wdFirstCharacterLineNumber).ToString() & " 行"
+                                        objParRange.Information(wdFirstCharacterLineNumber).ToString() & " 行"
                             aList.Add(tWord)
 
                         End If
@@ -216,14 +216,14 @@ Friend Class clsSearch
 
                 ' Each paragraph's objects are released inside the loop. The Finally block covers
                 ' the last ones if an exception leaves the loop.
-                MRComObject(objParNum)
+                MRComObject(objParRange)
                 MRComObject(objPar)
 
             Next iPar
 
         Finally
 
-            MRComObject(objParNum)
+            MRComObject(objParRange)
             MRComObject(objPar)
             MRComObject(objParas)
 

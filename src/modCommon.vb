@@ -62,7 +62,7 @@ Public Module modCommon
 
     ''' <summary>
     ''' Compiles oRegExp. In regex mode the text is the pattern itself; otherwise it is made a pattern
-    ''' by the rules of CheckUtil.IsMach_Regex, where "|" separates several conditions.
+    ''' by the rules of CheckUtil.IsMatch_Regex, where "|" separates several conditions.
     ''' </summary>
     ''' <param name="sSearch">検索文字列</param>
     ''' <param name="bWide">True=全角半角を区別する</param>

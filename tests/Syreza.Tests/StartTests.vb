@@ -20,7 +20,7 @@ Public Class StartTests
                                    End Sub)
                    IniUtil.SetString("lvwSearch", "ColWidth", "3000000000|194|60|116", Ui.Ini)
                    Ui.Restart(Sub(f)
-                                       bOption = f.grpSerchOption.Enabled
+                                       bOption = f.grpSearchOption.Enabled
                                        oHistory.AddRange(f.cboSearch.Items.Cast(Of String)())
                                        iWidth = f.lvwSearch.Columns(0).Width
                                    End Sub)
