@@ -146,7 +146,7 @@ Public Class BaseForm
     End Sub
 
 
-    Private Sub FormEx_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub BaseForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             If _SaveLocation Then
                 FrmLoadLocation(Me)
@@ -160,7 +160,7 @@ Public Class BaseForm
             MessageBox.Show(ex.Message & vbNewLine & ex.StackTrace, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
-    Private Sub FormEx_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub BaseForm_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         Try
             If _SaveLocation Then
                 FrmSaveLocation(Me)
@@ -170,7 +170,7 @@ Public Class BaseForm
             MessageBox.Show(ex.Message & vbNewLine & ex.StackTrace, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
-    Private Sub FormEx_ResizeBegin(sender As System.Object, e As System.EventArgs) Handles Me.ResizeBegin
+    Private Sub BaseForm_ResizeBegin(sender As System.Object, e As System.EventArgs) Handles Me.ResizeBegin
         Try
             bWindowResizing = True
 
@@ -178,7 +178,7 @@ Public Class BaseForm
             MessageBox.Show(ex.Message & vbNewLine & ex.StackTrace, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
-    Private Sub FormEx_ResizeEnd(sender As System.Object, e As System.EventArgs) Handles Me.ResizeEnd
+    Private Sub BaseForm_ResizeEnd(sender As System.Object, e As System.EventArgs) Handles Me.ResizeEnd
         Try
             bWindowResizing = False
 
@@ -186,7 +186,7 @@ Public Class BaseForm
             MessageBox.Show(ex.Message & vbNewLine & ex.StackTrace, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
-    Private Sub FormEx_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub BaseForm_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
 
         Try
             If bWindowResizing = False AndAlso bFormShown = True Then
@@ -219,7 +219,7 @@ Public Class BaseForm
         End Try
     End Sub
 
-    Private Sub FormEx_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub BaseForm_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Try
             ' With CloseBox off, Alt+F4 is marked handled when this form receives it.
             If Not _CloseBox AndAlso (e.KeyCode = Keys.F4 And e.Alt) Then

@@ -31,7 +31,7 @@ Public Class BaseListView
         AllowDeleteRow = True
     End Sub
 
-    Private Sub ListViewEx_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub BaseListView_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Try
             ' Only Ctrl+A counts here. Holding Alt or Shift as well cancels it.
             If e.Alt = False AndAlso e.Control = True AndAlso e.Shift = False AndAlso e.KeyCode = Keys.A Then

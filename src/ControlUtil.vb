@@ -397,8 +397,6 @@ Public Class ControlUtil
 
     Public Shared Sub Init_Application_Setting(ByVal oControls As Control)
 
-        Dim sFormName As String = oControls.Name
-
         For Each oC As Control In Get_All_Controls(oControls)
             Select Case True
                 ' MaskedTextBox and NumericUpDown do not derive from TextBox, and DateTimePicker

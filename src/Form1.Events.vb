@@ -647,17 +647,13 @@ Partial Public Class Form1
     '   コピー時、オマケ項目を表示するか
     'Replace, Search両方で実行するが、tabSyori状態が大本なので、Viewの個別処理は不要．
     Private Sub mnuEdits_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuEdits.DropDownOpening
-        Dim lvwChange As Syreza.ListViewFile = Nothing
-
         Try
             Dim bolReplace As Boolean
 
-            ' Only bolReplace drives the menu. The extra copy items apply to the replace tab only.
+            ' The extra copy items apply to the replace tab only.
             If Me.tabSyori.SelectedIndex = 0 Then
-                lvwChange = Me.lvwSearch                    'Search
                 bolReplace = False
             Else
-                lvwChange = Me.lvwReplace                   'Replace
                 bolReplace = True
             End If
 
@@ -668,9 +664,6 @@ Partial Public Class Form1
 
         Catch ex As Exception
             ErrException(ex)
-
-        Finally
-            lvwChange = Nothing
 
         End Try
     End Sub
@@ -756,7 +749,7 @@ Partial Public Class Form1
                                                                         cboSearch.GotFocus, cboUpDown.GotFocus, grpSearch.GotFocus, _
                                                                         lvwSearch.GotFocus, chkRegEx.GotFocus, chkSearchWord.GotFocus, _
                                                                         chkSearchShape.GotFocus, chkSearchTable.GotFocus
-        Dim obj As String
+        Dim sName As String
 
         ' A hint is only written into an empty label, so non-empty status text is not overwritten.
         ' The LostFocus handlers below empty the label again when focus leaves these controls.
@@ -764,12 +757,12 @@ Partial Public Class Form1
 
         ' sender is Object, so Name is read late-bound. Every control listed in Handles must
         ' expose a Name property.
-        obj = sender.Name.ToString                          'コントロール
+        sName = sender.Name.ToString                          'コントロール
 
-        If btnSearch.Name = obj Then                          'ボタン
+        If btnSearch.Name = sName Then                          'ボタン
             'ステータス表示
             Me.tssLabel.Text = "検索を開始します。" & Chr(32)
-        ElseIf cboSearch.Name = obj Then                'コンボボックス 
+        ElseIf cboSearch.Name = sName Then                'コンボボックス 
             ' With regex on, "|" is ordinary alternation inside one pattern. Without it, the tool
             ' splits the text on "|" into several separate conditions, and the hint reflects that
             ' difference.
@@ -780,28 +773,28 @@ Partial Public Class Form1
                 'ステータス表示
                 Me.tssLabel.Text = """|""で区切ると複数条件で検索可能です。" & Chr(32)
             End If
-        ElseIf cboUpDown.Name = obj Then                  'コンボボックス
+        ElseIf cboUpDown.Name = sName Then                  'コンボボックス
             'ステータス表示
             Me.tssLabel.Text = "下：上から下に検索します。　上：下から上に検索します。"
-        ElseIf chkUpLow.Name = obj Then                          'チェックボックス
+        ElseIf chkUpLow.Name = sName Then                          'チェックボックス
             'ステータス表示
             Me.tssLabel.Text = "[A]と[a]を区別します。"
-        ElseIf chkWide.Name = obj Then                          'チェックボックス
+        ElseIf chkWide.Name = sName Then                          'チェックボックス
             'ステータス表示
             Me.tssLabel.Text = "[A]と[Ａ]を区別します。"
-        ElseIf Me.lvwSearch.Name = obj Then
+        ElseIf Me.lvwSearch.Name = sName Then
             'ステータス表示
             Me.tssLabel.Text = "ファイル、フォルダをDrag＆Dropで追加可能です。" & Chr(32)
-        ElseIf Me.chkRegEx.Name = obj Then
+        ElseIf Me.chkRegEx.Name = sName Then
             'ステータス表示
             Me.tssLabel.Text = "正規表現で検索します。" & Chr(32)
-        ElseIf Me.chkSearchWord.Name = obj Then
+        ElseIf Me.chkSearchWord.Name = sName Then
             'ステータス表示
             Me.tssLabel.Text = "セルを検索対象にします。" & Chr(32)
-        ElseIf Me.chkSearchShape.Name = obj Then
+        ElseIf Me.chkSearchShape.Name = sName Then
             'ステータス表示
             Me.tssLabel.Text = "シェイプ内を検索対象にします。" & Chr(32)
-        ElseIf Me.chkSearchTable.Name = obj Then
+        ElseIf Me.chkSearchTable.Name = sName Then
             'ステータス表示
             Me.tssLabel.Text = "テーブル内を検索対象にします。" & Chr(32)
 
@@ -839,19 +832,19 @@ Partial Public Class Form1
     '= パネル入場以降 : ステータス表示 =============================
     Private Sub grpReplace_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnReplace.GotFocus, txtSearch.GotFocus, _
                                                                                                     cboReplace.GotFocus, grpReplace.GotFocus, lvwReplace.GotFocus
-        Dim obj As String
+        Dim sName As String
 
         If Me.tssLabel.Text <> "" Then Exit Sub                'ステータスバー表示
 
-        obj = sender.Name.ToString                          'コントロール
+        sName = sender.Name.ToString                          'コントロール
 
-        If btnReplace.Name = obj Then                          'ボタン
+        If btnReplace.Name = sName Then                          'ボタン
             'ステータス表示
             Me.tssLabel.Text = "置換を開始します。" & Chr(32)
-        ElseIf txtSearch.Name = obj Then                         '検索条件
+        ElseIf txtSearch.Name = sName Then                         '検索条件
             'ステータス表示
             Me.tssLabel.Text = "検索条件"
-        ElseIf cboReplace.Name = obj Then                        '置換条件
+        ElseIf cboReplace.Name = sName Then                        '置換条件
             ' Without regex, the replacement is split on "|" as well and must have as many parts
             ' as the search. For example, search "a|b" needs a replacement such as "x|y".
             If Me.chkRegEx.Checked = True Then
@@ -861,7 +854,7 @@ Partial Public Class Form1
                 'ステータス表示
                 Me.tssLabel.Text = """|""で区切ると複数条件で置換可能です。ただし、検索条件と同じ数の条件が必要です。" & Chr(32)
             End If
-        ElseIf lvwReplace.Name = obj Then
+        ElseIf lvwReplace.Name = sName Then
             'ステータス表示
             Me.tssLabel.Text = "ダブルクリックで対象セルにあわせてファイルを開きます。"
 
